@@ -298,9 +298,9 @@ Public Class clsProjection
 	''' <returns></returns>
 	Public Function ProjectPoint(ByRef Coordinate As Coordinate, EPSGSource As clsCoordinateSystems.eKnownEPSGSystems, EPSGTarget As clsCoordinateSystems.eKnownEPSGSystems) As Boolean
 
-		' Undefined is rejected on either side before the codes are cast to Integer.
-		If EPSGSource = clsCoordinateSystems.eKnownEPSGSystems.Undefined Then Return False
-		If EPSGTarget = clsCoordinateSystems.eKnownEPSGSystems.Undefined Then Return False
+		' Unbekannt is rejected on either side before the codes are cast to Integer.
+		If EPSGSource = clsCoordinateSystems.eKnownEPSGSystems.Unbekannt Then Return False
+		If EPSGTarget = clsCoordinateSystems.eKnownEPSGSystems.Unbekannt Then Return False
 		If EPSGSource = EPSGTarget Then Return True
 
 		Return ProjectPoint(Coordinate.X, Coordinate.Y, CInt(EPSGSource), CInt(EPSGTarget))
@@ -362,8 +362,8 @@ Public Class clsProjection
 	''' <returns></returns>
 	Public Function ProjectPoint(ByRef x As Double, ByRef y As Double, EPSGSource As clsCoordinateSystems.eKnownEPSGSystems, EPSGTarget As clsCoordinateSystems.eKnownEPSGSystems) As Boolean
 
-		If EPSGSource = clsCoordinateSystems.eKnownEPSGSystems.Undefined Then Return False
-		If EPSGTarget = clsCoordinateSystems.eKnownEPSGSystems.Undefined Then Return False
+		If EPSGSource = clsCoordinateSystems.eKnownEPSGSystems.Unbekannt Then Return False
+		If EPSGTarget = clsCoordinateSystems.eKnownEPSGSystems.Unbekannt Then Return False
 		If EPSGSource = EPSGTarget Then Return True
 
 		Return ProjectPoint(x, y, CInt(EPSGSource), CInt(EPSGTarget))
