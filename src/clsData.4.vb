@@ -6,13 +6,14 @@ Partial Public Class clsData
 
     ''' <summary>
     ''' Liest die gespeicherte Fläche eines Typs aus dem eingebetteten WKT-Text (WGS84, X = Länge);
-    ''' Nothing für einen Wert ohne Fläche.
+    ''' Zeilen, die mit "#" beginnen, sind Anmerkungen. Nothing für einen Wert ohne Fläche.
     ''' </summary>
     Private Function Lesen(ByVal Type As eGeometrys) As Geometry
         Using Strom As Stream = GetType(clsData).Assembly.GetManifestResourceStream("NORNERIO.Standard.GIS." & Type.ToString() & ".wkt")
             If Strom Is Nothing Then Return Nothing
             Using Leser As New StreamReader(Strom)
-                Return New WKTReader().Read(Leser.ReadToEnd())
+                Dim Zeilen = Leser.ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(z) Not z.StartsWith("#"))
+                Return New WKTReader().Read(String.Join(" ", Zeilen))
             End Using
         End Using
     End Function
