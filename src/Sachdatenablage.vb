@@ -245,11 +245,11 @@ Friend Class Sachdatendatei
 
                     Case "L"c
                         Dim BooleText As String = Roh.Trim().ToUpperInvariant()
-                        ' Logical fields hold "True" or "False" as text because they are
-                        ' string columns. Any other letter, such as "?", becomes DBNull.
+                        ' Logical fields hold "T" or "F" as text, which fits their width and
+                        ' is written back as is. Any other letter, such as "?", becomes DBNull.
                         Select Case BooleText
-                            Case "T", "Y", "J", "1" : Return "True"
-                            Case "F", "N", "0" : Return "False"
+                            Case "T", "Y", "J", "1" : Return "T"
+                            Case "F", "N", "0" : Return "F"
                             Case Else : Return DBNull.Value
                         End Select
 

@@ -51,7 +51,7 @@ Partial Public Class clsFunctions
 			Select Case curChar
 				' Lowercase column and row letters are raised to uppercase. Only a to d stay
 				' lowercase, because they mark sub-columns.
-				Case "e", "f", "g", "h", "i", "k", "l", "m", "v", "x"
+				Case "e", "f", "g", "h", "i", "j", "k", "l", "m", "v", "x"
 					curChar = curChar.ToUpper
 			End Select
 

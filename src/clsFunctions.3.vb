@@ -170,6 +170,8 @@ Partial Public Class clsFunctions
                 oExtent = New Ausdehnung(oGeometry.EnvelopeInternal.MinX, oGeometry.EnvelopeInternal.MinY,
                                          oGeometry.EnvelopeInternal.MaxX, oGeometry.EnvelopeInternal.MaxY)
             End If
+        ElseIf oExtent.IstLeer() Then
+            oExtent.Erweitere(New Ausdehnung(oGeometry.EnvelopeInternal))
         Else
             If TypeOf oGeometry Is Point Then
                 If oExtent.MinX > CType(oGeometry, Point).X Then oExtent.MinX = CType(oGeometry, Point).X
@@ -592,7 +594,7 @@ Partial Public Class clsFunctions
                 Return Factory.CreatePolygon(ring, Holes.ToArray)
             End If
         ElseIf TypeOf (MapObject) Is Linienzug Then
-            Return Factory.CreateLineString(AlsKoordinaten(CType(MapObject, Linienzug).Punkte))
+            Return Factory.CreateLineString(CType(MapObject, Linienzug).Punkte.Select(Function(e) New Coordinate(e.Lng, e.Lat)).ToArray)
         ElseIf TypeOf (MapObject) Is Markierung Then
             ' Longitude becomes X and latitude becomes Y, the same axis order as xWGS84 and
             ' yWGS84.

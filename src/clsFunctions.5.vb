@@ -47,7 +47,7 @@ Partial Public Class clsFunctions
         ' Beschriftungsfeld:
         Dim oBeschriftung As String = ""
         If oBeschriftungsfeld Then
-          oBeschriftung = Eintrag.Datenzeile(Beschriftungsfeld)
+          oBeschriftung = Eintrag.Wert(Beschriftungsfeld)
         End If
 
         ' Without a key field the Tag is the label text. With one, it is the raw value of the key
@@ -292,7 +292,7 @@ Partial Public Class clsFunctions
     oSeitenlaenge_x = oSeitenlaenge_x / LineLength
     oSeitenlaenge_x = oSeitenlaenge_x * oX
 
-    Dim oSeitenlaenge_y As Double
+    Dim oSeitenlaenge_y As Double = oX
 
     oY = ((oSeitenlaenge_y * oSeitenlaenge_y) - (oSeitenlaenge_x * oSeitenlaenge_x))
     oY = System.Math.Sqrt(System.Math.Abs(oY))

@@ -780,7 +780,7 @@ Partial Public Class clsFunctions
             ' Objekte is indexed by row position, so it must stay in the same order as the rows of
             ' Sachdaten.
             Index = FeatureSet.Sachdaten.Rows.IndexOf(Row)
-            returnliste.Objekte.Add(FeatureSet.Objekte(Index))
+            returnliste.Hinzufuegen(FeatureSet.Objekte(Index).Geometrie, Row.ItemArray)
         Next
 
         Return returnliste

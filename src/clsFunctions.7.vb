@@ -216,7 +216,7 @@ Partial Public Class clsFunctions
         Dim dR As Double
 
         For i As Integer = 0 To oPoly.NumPoints - 1
-            If oPoly.Coordinates(i).X < XMinWert Or XMinWert = 0 Then
+            If oPoly.Coordinates(i).X < XMinWert Or i = 0 Then
                 XMinWert = oPoly.Coordinates(i).X
                 iXMin = i
             End If
@@ -314,7 +314,7 @@ Partial Public Class clsFunctions
                         Sekunde = 0
                     End If
                     If Minute > 59 Then
-                        Grad += 1
+                        Grad += If(Dezimalgrad < 0, -1, 1)
                         Minute = 0
                     End If
                 End If
@@ -346,7 +346,7 @@ Partial Public Class clsFunctions
                     Sekunde = 0
                 End If
                 If Minute > 59 Then
-                    Grad += 1
+                    Grad += If(Dezimalgrad < 0, -1, 1)
                     Minute = 0
                 End If
 
@@ -398,7 +398,7 @@ Partial Public Class clsFunctions
             Sekunde = 0
         End If
         If Minute > 59 Then
-            Grad += 1
+            Grad += If(Dezimalgrad < 0, -1, 1)
             Minute = 0
         End If
         If IsBreite Then

@@ -605,7 +605,6 @@ Partial Public Class clsFunctions
     ''' <param name="oPoint">Point, zu dem der Index ermittelt werden soll.</param>
     Public Shared Function GetClosestPointIndex(oGeo As Geometry, oPoint As Point) As Integer
 
-        ' An AktDist of 0 serves as the marker for "nothing found yet".
         Dim AktDist As Double = 0
         Dim ActDistGeom As Double
         Dim oFoundIndex As Integer = -1
@@ -620,7 +619,7 @@ Partial Public Class clsFunctions
             Dim oGeom As Geometry = oGeometryFactory.Factory.CreatePoint(New Coordinate(oGeo.Coordinates(i).X, oGeo.Coordinates(i).Y))
             ActDistGeom = oGeom.Distance(oPoint)
             ' The strict "<" keeps the earlier vertex when two are equally close.
-            If ((AktDist = 0) Or (ActDistGeom < AktDist)) Then
+            If ((oFoundIndex = -1) Or (ActDistGeom < AktDist)) Then
                 AktDist = ActDistGeom
                 oFoundIndex = i
             End If

@@ -608,31 +608,31 @@ Public Class clsRasterItem
                 If d1 = 9999 Then
                     Select Case i
                         Case 1
-                            d1 = _Y1
+                            d1 = oy1
                             ii1 = 1
                         Case 2
-                            d1 = _Y2
+                            d1 = oy2
                             ii1 = 2
                         Case 3
-                            d1 = _Y3
+                            d1 = oy3
                             ii1 = 3
                         Case 4
-                            d1 = _Y4
+                            d1 = oy4
                             ii1 = 4
                     End Select
                 Else
                     Select Case i
                         Case 1
-                            d2 = _Y1
+                            d2 = oy1
                             ii2 = 1
                         Case 2
-                            d2 = _Y2
+                            d2 = oy2
                             ii2 = 2
                         Case 3
-                            d2 = _Y3
+                            d2 = oy3
                             ii2 = 3
                         Case 4
-                            d2 = _Y4
+                            d2 = oy4
                             ii2 = 4
                     End Select
                 End If

@@ -1,0 +1,53 @@
+Imports NORNERIO.Standard.WebTile.Geometrie
+
+Public Class GeometryMendTests
+
+    Private Shared ReadOnly Fabrik As New GeometryFactory()
+
+    <Fact>
+    Public Sub OffenerLinienzugBleibtOffen()
+        Dim Zug As New WebTile.Steuerung.Linienzug(New List(Of PunktLatLng) From {New PunktLatLng(0, 0), New PunktLatLng(0, 1), New PunktLatLng(1, 1)})
+        Dim Linie As LineString = New clsFunctions().MapObjectToGeometry(Zug)
+        Assert.Equal(3, Linie.NumPoints)
+        Assert.False(Linie.IsClosed)
+    End Sub
+
+    <Fact>
+    Public Sub GradUebertragGehtVonNullWeg()
+        Assert.Equal("49° 00' 00'' S", clsFunctions.Dezimalgrad2GradString(-48.99999, True))
+        Assert.Equal("1° 00' 00'' W", clsFunctions.Dezimalgrad2GradString(-0.99999, False))
+        Assert.Equal("49° 00' 00'' S", clsFunctions.Dezimalgrad2GradString(-48.99999, clsFunctions.eNotationGeographischeKoordinaten.Grad_Minute_Sekunde, True, False))
+        Assert.StartsWith("49° 00' ", clsFunctions.Dezimalgrad2GradString(-48.99999, clsFunctions.eNotationGeographischeKoordinaten.Grad_Minute_DezimalSekunde, True, True))
+    End Sub
+
+    <Fact>
+    Public Sub GenauerTrefferAufStuetzpunkt()
+        Dim Linie = Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(10, 0), New Coordinate(20, 0)})
+        Assert.Equal(0, clsFunctions.GetClosestPointIndex(Linie, Fabrik.CreatePoint(New Coordinate(0, 0))))
+    End Sub
+
+    <Fact>
+    Public Sub UhrzeigersinnMitMinimumBeiXNull()
+        Dim Ring = Fabrik.CreatePolygon({New Coordinate(1, 0), New Coordinate(0, 1), New Coordinate(1, 2), New Coordinate(2, 1), New Coordinate(1, 0)})
+        Assert.True(clsFunctions.IsClockwise(Ring))
+    End Sub
+
+    <Fact>
+    Public Sub LeereAusdehnungWaechst()
+        Dim Ausdehnung As New Ausdehnung()
+        Call New clsFunctions().AddToExtent(Ausdehnung, Fabrik.CreatePoint(New Coordinate(3, 4)))
+        Assert.Equal(New Ausdehnung(3, 4, 3, 4), Ausdehnung)
+    End Sub
+
+    <Fact>
+    Public Sub MittelpunktEinerLinie()
+        Dim f As New clsFunctions()
+        Dim Schraeg = f.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(1, 10)}))
+        Assert.Equal(0.5, Schraeg.X, 6)
+        Assert.Equal(5.0, Schraeg.Y, 6)
+        Dim Senkrecht = f.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(0, 7), New Coordinate(0, 10)}))
+        Assert.Equal(0.0, Senkrecht.X, 6)
+        Assert.Equal(5.0, Senkrecht.Y, 6)
+    End Sub
+
+End Class
