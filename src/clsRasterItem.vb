@@ -30,8 +30,7 @@ Public Class clsRasterItem
             ' Corners are converted from the old projection to the new one only when an old
             ' one is set and none of the eight coordinates is zero. Otherwise the string is
             ' stored and the corners stay as they are. _PROJ4 is assigned after the
-            ' conversion, which reads the old value. The cached _Source and _Target are not
-            ' reset here.
+            ' conversion, which reads the old value.
             If Not _PROJ4 = "" And Not _X1 = 0 And Not _X2 = 0 And Not _X3 = 0 And Not _X4 = 0 And Not _Y1 = 0 And Not _Y2 = 0 And Not _Y3 = 0 And Not _Y4 = 0 Then
                 Dim oProjection As New clsProjection
                 oProjection.ProjectPoint(_X1, _Y1, _PROJ4, value)
@@ -821,11 +820,10 @@ Public Class clsRasterItem
         If PROJ4 = "" Then PROJ4 = _PROJ4
         If Length > 8 Then Length = 8
 
-        ' _Source and _Target are created on the first call only and then kept, and
-        ' GetRasterCenter shares them. Later calls compare against those first systems even if
-        ' PROJ4 or the argument has changed since.
-        If _Source Is Nothing Then _Source = New clsCoordinateSystem(_PROJ4)
-        If _Target Is Nothing Then _Target = New clsCoordinateSystem(PROJ4)
+        ' _Source and _Target are set on every call, so each call compares the systems it is
+        ' given.
+        _Source = New clsCoordinateSystem(_PROJ4)
+        _Target = New clsCoordinateSystem(PROJ4)
         If Not _Source(_Target.PROJ4String) Then
             ' X and Y are ByVal, so any conversion into the cell's projection changes only the
             ' local copies.
@@ -893,8 +891,8 @@ Public Class clsRasterItem
 
         If PROJ4 = "" Then PROJ4 = _PROJ4
 
-        If _Source Is Nothing Then _Source = New clsCoordinateSystem(_PROJ4)
-        If _Target Is Nothing Then _Target = New clsCoordinateSystem(PROJ4)
+        _Source = New clsCoordinateSystem(_PROJ4)
+        _Target = New clsCoordinateSystem(PROJ4)
         If Not _Source(_Target.PROJ4String) Then
             If Not New clsProjection().ProjectPoint(oM1X, oM1Y, _PROJ4, PROJ4) Then Return Nothing
         End If

@@ -8,6 +8,13 @@ Public Class RasterMendTests
     End Sub
 
     <Fact>
+    Public Sub RasterwertNachRastermitteInAnderemSystem()
+        Dim Zelle = New clsFunctions().GetLAEA10Item(10.05, 52.05, clsCoordinateSystems.Proj4_WGS84)
+        Assert.NotNull(Zelle.GetRasterCenter(1))
+        Assert.Equal(1444, Zelle.GetRasterValue(10.05, 52.05, clsCoordinateSystems.Proj4_WGS84))
+    End Sub
+
+    <Fact>
     Public Sub KleinesJImMattfeld()
         Assert.Single(New clsFunctions().GetMattfeldItems("j II"))
     End Sub
