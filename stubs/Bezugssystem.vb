@@ -196,6 +196,10 @@ Namespace NORNERIO.Standard.WebTile.Projektion
             Try
                 If _Abbildung = "cea" Then
                     CeaZurueck(X, Y)
+                ElseIf _Abbildung = "laea" AndAlso X = _Werte(3) AndAlso Y = _Werte(4) Then
+                    ' ProjNET gives longitude 0 for the centre of the projection itself
+                    X = _Werte(1)
+                    Y = _Werte(0)
                 ElseIf _Hin IsNot Nothing Then
                     Umrechnen(_Hin, X, Y)
                 End If
