@@ -613,7 +613,11 @@ Partial Public Class clsFunctions
         End Select
 
 
-        TargetEPSG = CoordSys.GetEPSGForAreaCalculation(oGeometry.Centroid.X, oGeometry.Centroid.Y)
+        ' The metric system is chosen by the centre in EPSG 4326, as in BufferGeometry.
+        Dim x As Double = oGeometry.Centroid.X
+        Dim y As Double = oGeometry.Centroid.Y
+        If EPSG <> 4326 Then Me.Proj.ProjectPoint(x, y, EPSG, 4326)
+        TargetEPSG = CoordSys.GetEPSGForAreaCalculation(x, y)
         If TargetEPSG = 0 Then TargetEPSG = 6933
 
         ' The work is done on a copy so the caller's geometry keeps its coordinate system.

@@ -119,6 +119,12 @@ Public Class ProjektionTests
         Nahe(5803099.96, Flaeche.EnvelopeInternal.MaxY, 0.02)
     End Sub
 
+    ' Half the diagonal, measured in LAEA (EPSG 3035) for a square given in UTM
+    <Fact>
+    Public Sub GroessterAbstandZurMitte()
+        Nahe(707.1, New clsFunctions().GetMaxDistanceToCenter(Quadrat(), 25832), 0.5)
+    End Sub
+
     ' In UTM the square is measured as it is; in WGS84 it is measured in LAEA, where cs2cs's corners
     ' give 1000737.812 m² and 4001.4754 m.
     <Fact>
