@@ -572,6 +572,7 @@ Public Class Shapeablage
             clsFunctions.DeleteShapeFile(Dateiname)
             If Not System.IO.File.Exists(TempFilename) Then Return False
             If Not clsFunctions.MoveShapeFile(TempFilename, Dateiname) Then Return False
+            Satz.Dateiname = Dateiname
         Else
             'Gleich am Ziel speichern
             Satz.SpeichereAls(Dateiname, True)
@@ -580,7 +581,7 @@ Public Class Shapeablage
         SchreibePRJ(Dateiname, EPSG)
         ' The result is only whether the .shp file exists at the target. The projection file
         ' may be missing without affecting it.
-        Return System.IO.File.Exists(Dateiname)
+        Return System.IO.File.Exists(System.IO.Path.ChangeExtension(Dateiname, ".shp"))
 
     End Function
 

@@ -63,6 +63,20 @@ Public Class ShapeTests
         Assert.True(F.IstStimmig())
     End Sub
 
+    ' A name without .shp is written as name.shp; a network path is written locally and moved there.
+    <Fact>
+    Public Sub SchreibenOhneEndungUndAufNetzpfad()
+        Dim Satz = SatzMitFeldern()
+        Satz.Hinzufuegen(Fabrik.CreatePoint(New Coordinate(1, 2)))
+        Dim Ordner = NeuerOrdner()
+        Assert.True(Shapeablage.Schreibe(Satz, Path.Combine(Ordner, "ohne"), 25832))
+        Assert.True(File.Exists(Path.Combine(Ordner, "ohne.shp")))
+        Dim Netz = "/" & Path.Combine(Ordner, "netz.shp")
+        Assert.True(Shapeablage.Schreibe(Satz, Netz, 25832))
+        Assert.Equal(Netz, Satz.Dateiname)
+        Assert.Equal(25832, Vektorsatz.OeffneDatei(Netz).EPSG)
+    End Sub
+
     <Fact>
     Public Sub FehlerhafteDateinamen()
         Assert.False(Shapeablage.Schreibe(New Vektorsatz(), " ", 25832))
