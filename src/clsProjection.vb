@@ -563,8 +563,8 @@ Public Class clsProjection
 
 		If Proj4Source.Trim = "" OrElse Proj4Target.Trim = "" Then Return False
 
-		Dim EpsgSrc = CoordSystems.GetEPSGFromProj4String(Proj4Source)
-		Dim EpsgTarget = CoordSystems.GetEPSGFromProj4String(Proj4Target)
+		Dim EpsgSrc = If(IsNumber(Proj4Source), CInt(Proj4Source), CoordSystems.GetEPSGFromProj4String(Proj4Source))
+		Dim EpsgTarget = If(IsNumber(Proj4Target), CInt(Proj4Target), CoordSystems.GetEPSGFromProj4String(Proj4Target))
 
 		If EpsgSrc = 0 OrElse EpsgTarget = 0 Then Return False
 		If EpsgSrc = EpsgTarget Then Return True

@@ -708,6 +708,7 @@ Public Class clsRasterItem
             ' The centre is tested first. For a rectangular cell the centroid is a corner of
             ' every quadrant, so the loop below would hand it to quadrant 1.
             If Math.Round(oPolygon.Centroid.X, 5) = Math.Round(Point.X, 5) And Math.Round(oPolygon.Centroid.Y, 4) = Math.Round(Point.Y, 4) Then
+                GetChild(ReturnValueIfCenter, oX1, oY1, oX2, oY2, oX3, oY3, oX4, oY4)
                 Return ReturnValueIfCenter
             End If
 
@@ -838,9 +839,9 @@ Public Class clsRasterItem
         oY1 = _Y1 : oY2 = _Y2 : oY3 = _Y3 : oY4 = _Y4
 
         ' The loop ends when a level finds no quadrant or when the code reaches Length digits.
-        ' A centre hit does not narrow the corners, so every later level hits the centre
-        ' again. With the default ReturnValueIfCenter of 1 and Length 4, a point at the cell
-        ' centre gives 1111.
+        ' A centre hit narrows the corners to quadrant ReturnValueIfCenter, of which the point
+        ' is then a corner. With the default of 1 and Length 4, a point at the cell centre
+        ' gives 1444.
         Do
             iChild = GetChildRaster(oPoint, oX1, oY1, oX2, oY2, oX3, oY3, oX4, oY4, ReturnValueIfCenter)
 

@@ -151,6 +151,14 @@ Public Class ProjektionTests
     End Sub
 
     <Fact>
+    Public Sub PunktreihenMitEpsgAlsText()
+        Dim X = {9.732}, Y = {52.3705}, Z = {0.0}
+        Assert.True(Projektion.ProjectPoints(X, Y, Z, "4326", "25832"))
+        Nahe(549835.9357, X(0), 0.05)
+        Nahe(5802499.7085, Y(0), 0.05)
+    End Sub
+
+    <Fact>
     Public Sub Proj4NachWgs84()
         Dim X = 3549928.127, Y = 5804382.3005
         Assert.True(Projektion.ProjectPointProj4NachWGS84(X, Y, "+proj=tmerc +lat_0=0 +lon_0=9 +k=1 +x_0=3500000 +y_0=0 +ellps=bessel +datum=potsdam"))
