@@ -50,4 +50,14 @@ Public Class GeometryMendTests
         Assert.Equal(5.0, Senkrecht.Y, 6)
     End Sub
 
+    ' Diagonal directions go through CourseAngle and the quadrant adjustments of GetAngle.
+    <Theory>
+    <InlineData(1, 1, 45)>
+    <InlineData(1, -1, 135)>
+    <InlineData(-1, -1, -135)>
+    <InlineData(-1, 1, -45)>
+    Public Sub WinkelInAllenQuadranten(dx As Double, dy As Double, Erwartet As Double)
+        Assert.Equal(Erwartet, New clsFunctions().GetAngle(10, 50, 10 + dx, 50 + dy), 9)
+    End Sub
+
 End Class
