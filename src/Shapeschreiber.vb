@@ -62,6 +62,8 @@ Friend Class Shapeschreiber
         SchreibeShp(shpDatei, inhalte, formtyp, gesamt, dateilaenge)
         SchreibeShx(shxDatei, inhalte, formtyp, gesamt)
         Sachdatendatei.Schreibe(Satz.Sachdaten, dbfDatei, Zeitstempel)
+        ' The .dbf names its code page in byte 29; an old .cpg at the target would take precedence.
+        File.Delete(basis & ".cpg")
     End Sub
 
 

@@ -1410,6 +1410,8 @@ Public Class clsCoordinateSystems
         intEPSG1 = GetEPSGFromProj4String(PROJ4_1)
         intEPSG2 = GetEPSGFromProj4String(PROJ4_2)
 
+        ' 0 (Unbekannt) is an enum member too, but stands for an unresolved text.
+        If intEPSG1 = 0 OrElse intEPSG2 = 0 Then Return False
         If IsKnownSystem(intEPSG1) = False Then Return False
         If IsKnownSystem(intEPSG2) = False Then Return False
 

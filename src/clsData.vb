@@ -48,6 +48,8 @@ Partial Public Class clsData
                 _Abstaende(Type) = indexierungserkenner
             End If
         End SyncLock
+        ' The facet index measures to the boundary only, so an object that meets the area gets 0 first.
+        If Schneidet(Type, Objekt) Then Return 0
         Return indexierungserkenner.Distance(Objekt)
     End Function
 

@@ -28,9 +28,8 @@ Partial Public Class clsFunctions
             Dim oSum = oLength
             oLength = oSum + oTempLine.Length
 
-            ' Both comparisons are strict. If the half length lands exactly on a vertex, no
-            ' segment matches and the result comes from the centroid check after the loop.
-            If oSum < oMyLength And oLength > oMyLength Then
+            ' A half length that lands exactly on a vertex ends the segment before it.
+            If oSum < oMyLength And oLength >= oMyLength Then
                 Dim oTempPunkt = GetPointInLineByLength(LineString.Coordinates(i), LineString.Coordinates(i + 1), oTempLine.Length, oMyLength - oSum)
                 ' The interpolated point can miss the line through rounding, so Contains may fail.
                 ' In that case the point is snapped to the nearest point on the line.
@@ -845,7 +844,8 @@ Weiter:
 
         For i = 0 To SourceFeatureSet.Objekte.Count - 1
             'Geometry
-            oGeometry = Factory.CreateGeometry(SourceFeatureSet.Objekte(i).Geometrie)
+            ' An object without geometry stays without geometry.
+            oGeometry = If(SourceFeatureSet.Objekte(i).Geometrie Is Nothing, Nothing, Factory.CreateGeometry(SourceFeatureSet.Objekte(i).Geometrie))
             Dim oObject = oFeatureSet.Hinzufuegen(oGeometry)
 
             'Attribute

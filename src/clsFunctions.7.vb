@@ -54,6 +54,12 @@ Partial Public Class clsFunctions
             If File.Exists(Path.GetDirectoryName(TargetFilePath) & "\" & Path.GetFileNameWithoutExtension(TargetFilePath) & ".sbx") = False Then Return False
         End If
 
+        'cpg Verschieben
+        If File.Exists(Path.GetDirectoryName(SourceFilePath) & "\" & Path.GetFileNameWithoutExtension(SourceFilePath) & ".cpg") Then
+            File.Move(Path.GetDirectoryName(SourceFilePath) & "\" & Path.GetFileNameWithoutExtension(SourceFilePath) & ".cpg", Path.GetDirectoryName(TargetFilePath) & "\" & Path.GetFileNameWithoutExtension(TargetFilePath) & ".cpg")
+            If File.Exists(Path.GetDirectoryName(TargetFilePath) & "\" & Path.GetFileNameWithoutExtension(TargetFilePath) & ".cpg") = False Then Return False
+        End If
+
         'shp Verschieben
         If File.Exists(Path.GetDirectoryName(SourceFilePath) & "\" & Path.GetFileNameWithoutExtension(SourceFilePath) & ".shp") Then
             File.Move(Path.GetDirectoryName(SourceFilePath) & "\" & Path.GetFileNameWithoutExtension(SourceFilePath) & ".shp", Path.GetDirectoryName(TargetFilePath) & "\" & Path.GetFileNameWithoutExtension(TargetFilePath) & ".shp")
@@ -109,6 +115,12 @@ Partial Public Class clsFunctions
         If File.Exists(Path.GetDirectoryName(ShapeFilePath) & "\" & Path.GetFileNameWithoutExtension(ShapeFilePath) & ".sbx") Then
             File.Delete(Path.GetDirectoryName(ShapeFilePath) & "\" & Path.GetFileNameWithoutExtension(ShapeFilePath) & ".sbx")
             If File.Exists(Path.GetDirectoryName(ShapeFilePath) & "\" & Path.GetFileNameWithoutExtension(ShapeFilePath) & ".sbx") Then Return False
+        End If
+
+        'cpg löschen
+        If File.Exists(Path.GetDirectoryName(ShapeFilePath) & "\" & Path.GetFileNameWithoutExtension(ShapeFilePath) & ".cpg") Then
+            File.Delete(Path.GetDirectoryName(ShapeFilePath) & "\" & Path.GetFileNameWithoutExtension(ShapeFilePath) & ".cpg")
+            If File.Exists(Path.GetDirectoryName(ShapeFilePath) & "\" & Path.GetFileNameWithoutExtension(ShapeFilePath) & ".cpg") Then Return False
         End If
 
         'shp Löschen

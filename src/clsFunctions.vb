@@ -244,7 +244,7 @@ Partial Public Class clsFunctions
     Public Function GetClosestPoint(Geometry As Geometry, Point As Coordinate) As Coordinate
         'Wenn der Punkt in der Geometry liegt, sich selber zurückgeben
         Dim x As Coordinate
-        'Vergleichsergebnis
+        'Vergleichsergebnis (projizierte Koordinaten, außerhalb von ±180/±90, in der Ebene gemessen)
         Dim dLength As Double
         'Zielausgabepunkt (nächst gelegener Punkt)
         Dim NaechsterPunkt As Coordinate = Nothing
@@ -256,7 +256,7 @@ Partial Public Class clsFunctions
             For i As Integer = 0 To Geometry.NumGeometries - 1
                 'Durchlaufe alle Koordinaten des Geometries
                 x = NaechsterPunktAufLinie(CType(Geometry.GetGeometryN(i), LineString), Point)
-                dLength = GetLengthFromWGS84(x.X, x.Y, Point.X, Point.Y)
+                dLength = If(Math.Abs(Point.X) > 180 Or Math.Abs(Point.Y) > 90, x.Distance(Point), GetLengthFromWGS84(x.X, x.Y, Point.X, Point.Y))
                 'bei der ersten Koordinate, oder wenn der neue Abstand geringer als der alte ist, ersetze durch die Neue
                 If dLastLength = -1 Or dLength < dLastLength Then
                     NaechsterPunkt = New Coordinate(x.X, x.Y)
@@ -284,7 +284,7 @@ Partial Public Class clsFunctions
                     Return Point
                 Else
                     x = NaechsterPunktAufLinie(PolygonToLineString(oPoly), Point)
-                    dLength = GetLengthFromWGS84(x.X, x.Y, Point.X, Point.Y)
+                    dLength = If(Math.Abs(Point.X) > 180 Or Math.Abs(Point.Y) > 90, x.Distance(Point), GetLengthFromWGS84(x.X, x.Y, Point.X, Point.Y))
                 End If
                 'bei der ersten Koordinate, oder wenn der neue Abstand geringer als der alte ist, ersetze durch die Neue
                 If dLastLength = -1 Or dLength < dLastLength Then

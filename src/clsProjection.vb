@@ -609,6 +609,7 @@ Public Class clsProjection
 			End If
 		Next
 
+		oFeatures.AusdehnungNeuRechnen()
 		Return True
 
 	End Function

@@ -55,9 +55,9 @@ Public Class clsTK25Mattfeld
         _DeltaGrad_Rechts.Clear()
         _DeltaGrad_Hoch = 0
         Dim TK25Item = Func.GetTK25Item(_TK25)
-        ' Without a polygon the step table stays empty, so every GetMattfeldItem call returns
-        ' Nothing.
-        If Not TK25Item.Polygon Is Nothing Then
+        ' Without a sheet or its polygon the step table stays empty, so every GetMattfeldItem
+        ' call returns Nothing.
+        If Not TK25Item Is Nothing AndAlso Not TK25Item.Polygon Is Nothing Then
             ' Corner 1 is top left, 2 top right and 4 bottom left, so these give the sheet bounds.
             _xMin = TK25Item.X1
             _yMin = TK25Item.Y4

@@ -27,7 +27,8 @@ Namespace NORNERIO.Standard.BaseClasses
 
         Public ReadOnly Property HostName As String
             Get
-                Return Wert("Data Source", "Server", "Host")
+                ' A SQL Server named instance ("host\instance") names its machine before the backslash.
+                Return Wert("Data Source", "Server", "Host").Split("\"c)(0)
             End Get
         End Property
 

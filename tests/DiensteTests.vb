@@ -69,6 +69,8 @@ Public Class DiensteTests
         Assert.Equal("N52E009-1", oCode.MapCode_NationalContext)
         AssertHannover(mFunktionen.MapCode_Decode(oCode.MapCode_National, oCode.MapCode_NationalContext, mProxy), 0.0001)
         AssertHannover(mFunktionen.MapCode_Decode(oCode.MapCode_International, "", mProxy), 0.0001)
+        ' A point on an exact step edge lies in the same cell in both codes.
+        Assert.Equal(mFunktionen.MapCode_Decode(oCode.MapCode_International, "", mProxy), mFunktionen.MapCode_Decode(oCode.MapCode_National, oCode.MapCode_NationalContext, mProxy))
 
         ' A context other than the local territory is looked up in the list of all territories of the point,
         ' ignoring case; one that is not in it gives no national code.

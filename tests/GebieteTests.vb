@@ -34,6 +34,8 @@ Public Class GebieteTests
     Public Sub AbstandVonStrassburgZuDeutschland()
         Dim abstand As Double = New clsData().Abstand(clsData.eGeometrys.Land_Deutschland_WGS84, New NetTopologySuite.Geometries.Point(7.75, 48.58))
         Assert.InRange(abstand, 0.001, 0.2)
+        ' Berlin lies inside, far from the border.
+        Assert.Equal(0.0, New clsData().Abstand(clsData.eGeometrys.Land_Deutschland_WGS84, New NetTopologySuite.Geometries.Point(13.4, 52.52)))
     End Sub
 
     <Fact>

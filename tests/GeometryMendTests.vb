@@ -48,6 +48,17 @@ Public Class GeometryMendTests
         Dim Senkrecht = f.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(0, 7), New Coordinate(0, 10)}))
         Assert.Equal(0.0, Senkrecht.X, 6)
         Assert.Equal(5.0, Senkrecht.Y, 6)
+        ' Half the length ends exactly on the middle vertex.
+        Assert.Equal(New Coordinate(2, 0), f.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(2, 0), New Coordinate(2, 2)})))
+    End Sub
+
+    ' Two 1 km squares in UTM 32; the point lies 200 m from the first and 800 m from the second.
+    <Fact>
+    Public Sub NaechsterTeilInProjiziertenKoordinaten()
+        Dim Teile = Fabrik.CreateMultiPolygon({
+            CType(Fabrik.ToGeometry(New Envelope(500000, 501000, 5800000, 5801000)), Polygon),
+            CType(Fabrik.ToGeometry(New Envelope(502000, 503000, 5800000, 5801000)), Polygon)})
+        Assert.Equal(New Coordinate(501000, 5800500), New clsFunctions().GetClosestPoint(Teile, New Coordinate(501200, 5800500)))
     End Sub
 
     ' Diagonal directions go through CourseAngle and the quadrant adjustments of GetAngle.

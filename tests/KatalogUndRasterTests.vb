@@ -74,6 +74,8 @@ Public Class KatalogUndRasterTests
         Assert.Equal(1, Eintraege(0).IndexSpalteChild)
         Assert.Equal(2, Eintraege(0).IndexZeileChild)
         Assert.Empty(Funktionen.GetMattfeldItems("Z 99"))
+        ' A sheet that does not exist has no cells.
+        Assert.Null(New clsTK25Mattfeld(12).GetMattfeldItem(1, 2))
     End Sub
 
 End Class

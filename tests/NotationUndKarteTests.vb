@@ -98,6 +98,8 @@ Public Class NotationUndKarteTests
         Assert.Equal(Speicherart.PostgreSql, Server.Art)
         Assert.DoesNotContain("provider", Server.Ort.ToLowerInvariant())
         Assert.Contains("password=geheim", Server.Ort.ToLowerInvariant())
+        ' A SQL Server named instance is reached through its machine.
+        Assert.Equal(Speicherart.SqlServer, DirectCast(clsFunctions.GetWebTileServerSpeicher("Provider=SQLOLEDB;Data Source=localhost\SQLEXPRESS;Initial Catalog=Kacheln;Integrated Security=SSPI"), DatenbankSpeicher).Art)
         Dim Fehler As String = ""
         Assert.Null(clsFunctions.GetWebTileServerSpeicher("Provider=Unbekannt;Data Source=localhost", Fehler))
         Assert.NotEqual("", Fehler)

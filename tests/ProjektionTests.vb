@@ -77,6 +77,8 @@ Public Class ProjektionTests
         Assert.False(Systeme.IsEqualData(25832, 4647))
         Assert.False(Systeme.IsEqualData(31468, 3398))
         Assert.False(Systeme.IsEqualData(4258, 4326))
+        ' Two unlisted systems are not equal for resolving to the same 0.
+        Assert.False(Systeme.IsEqualData("+proj=utm +zone=35 +ellps=GRS80 +units=m +no_defs", "+proj=utm +zone=36 +ellps=GRS80 +units=m +no_defs"))
     End Sub
 
     <Fact>
@@ -91,6 +93,7 @@ Public Class ProjektionTests
         Assert.True(Projektion.ProjectFeatureSet(Satz, Utm32, clsCoordinateSystems.Proj4_WGS84))
         Nahe(9.749172532, Satz(0).Geometrie.Coordinates(2).X, 0.000001)
         Nahe(52.374890306, Satz(0).Geometrie.Coordinates(2).Y, 0.000001)
+        Assert.Equal(Satz(0).Ausdehnung, Satz.Ausdehnung)
     End Sub
 
     <Fact>

@@ -28,6 +28,37 @@ Public Class ShapeMendTests
         End Try
     End Sub
 
+    ' An old .cpg at the target goes when a set is written over it; a .cpg moves and goes with the set.
+    <Fact>
+    Public Sub CpgDateiGehtMitDemSatz()
+        Dim Ordner As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim Pfad As String = Path.Combine(Ordner, "a.shp")
+        Try
+            Dim Satz As Vektorsatz = Punkte("Kröpcke")
+            Satz.SpeichereAls(Pfad)
+            File.WriteAllText(Path.Combine(Ordner, "a.cpg"), "UTF-8")
+            Satz.SpeichereAls(Pfad)
+            Assert.Equal("Kröpcke", clsFunctions.OpenShapeFile(Pfad)(0).Wert("NAME"))
+
+            File.WriteAllText(Path.Combine(Ordner, "a.cpg"), "1252")
+            Assert.True(clsFunctions.MoveShapeFile(Pfad, Path.Combine(Ordner, "b.shp")))
+            Assert.Equal({"b.cpg", "b.dbf", "b.shp", "b.shx"}, Directory.GetFiles(Ordner).Select(Function(d) Path.GetFileName(d)).OrderBy(Function(d) d))
+            Assert.True(New clsFunctions().DeleteShapeFile_Ex(Path.Combine(Ordner, "b.shp")))
+            Assert.Empty(Directory.GetFiles(Ordner))
+        Finally
+            Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub KopieBehaeltObjektOhneGeometrie()
+        Dim Satz As Vektorsatz = Punkte("A")
+        Satz.Hinzufuegen(Nothing, {"B"})
+        Dim Kopie As Vektorsatz = New clsFunctions().CopyFeatureSet(Satz)
+        Assert.Null(Kopie(1).Geometrie)
+        Assert.Equal("B", Kopie(1).Wert("NAME"))
+    End Sub
+
     <Fact>
     Public Sub AbfrageErgebnisTraegtSeineSachdaten()
         Dim Ergebnis As Vektorsatz = clsFunctions.GetQueryFeatureSet(Punkte("A", "B", "A"), "NAME = 'A'")

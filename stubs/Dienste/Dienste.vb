@@ -150,8 +150,9 @@ Module Dienste
 
     Private Function LokalerCode(ByVal Lat As Double, ByVal Lon As Double, ByVal Groesse As Integer) As String
         Dim oStellen As Integer = If(Groesse = 1, 3, 4)
-        Return Ziffern(CLng(Math.Floor((Lat - Math.Floor(Lat / Groesse) * Groesse) * Schritte)), oStellen) & "." &
-               Ziffern(CLng(Math.Floor((Lon - Math.Floor(Lon / Groesse) * Groesse) * Schritte)), oStellen)
+        ' Rounded before the floor, so a point on a step edge is not put one step low by the product.
+        Return Ziffern(CLng(Math.Floor(Math.Round((Lat - Math.Floor(Lat / Groesse) * Groesse) * Schritte, 6))), oStellen) & "." &
+               Ziffern(CLng(Math.Floor(Math.Round((Lon - Math.Floor(Lon / Groesse) * Groesse) * Schritte, 6))), oStellen)
     End Function
 
     ''' <summary>
