@@ -108,7 +108,12 @@ Friend Class Sachdatendatei
             If Inhalt.StartsWith("ISO") OrElse Inhalt.StartsWith("LATIN") Then
                 Return System.Text.Encoding.GetEncoding(Inhalt)
             ElseIf ZahlText <> "" Then
-                Return System.Text.Encoding.GetEncoding(CInt(ZahlText))
+                Try
+                    Return System.Text.Encoding.GetEncoding(CInt(ZahlText))
+                Catch ex As Exception When TypeOf ex Is System.ArgumentException OrElse TypeOf ex Is System.NotSupportedException
+                    ' Names such as "UTF-16" or "KOI8-R" hold digits that are no code page.
+                    Return System.Text.Encoding.GetEncoding(Inhalt)
+                End Try
             Else
                 Return System.Text.Encoding.GetEncoding(Inhalt)
             End If
@@ -192,6 +197,9 @@ Friend Class Sachdatendatei
                         WertOffset += FeldLaenge
                     Next Feld
                     Tabelle.Rows.Add(Zeile)
+                    ' A record flagged as deleted keeps its place, so row i still belongs to geometry i,
+                    ' and is marked deleted for the reader to drop.
+                    If DbfSatz(0) = cSatzGeloescht Then Zeile.AcceptChanges() : Zeile.Delete()
 
                 Next Satz
             End Using
@@ -297,6 +305,7 @@ Friend Class Sachdatendatei
                 Schreiber.Write(DbfDateikopfData)
 
                 'Feldliste
+                Dim Namen As New List(Of String)
                 For Each Feld As Sachfeld In Felder
                     Dim FeldDaten(31) As Byte
                     Dim NameBytes() As Byte = Zeichensatz.GetBytes(Feld.ColumnName)
@@ -304,6 +313,14 @@ Friend Class Sachdatendatei
                     ' area stays zero and the reader's scan for the first zero byte ends the
                     ' name there.
                     Dim NameLaenge As Integer = Math.Min(NameBytes.Length, 10)
+                    ' A cut name that an earlier field already has ends in "_2", "_3" and so on.
+                    Dim Nummer As Integer = 1
+                    While Namen.Contains(Zeichensatz.GetString(NameBytes, 0, NameLaenge))
+                        Nummer += 1
+                        NameBytes = Zeichensatz.GetBytes(Zeichensatz.GetString(NameBytes, 0, Math.Min(NameLaenge, 9 - Nummer.ToString().Length)) & "_" & Nummer)
+                        NameLaenge = NameBytes.Length
+                    End While
+                    Namen.Add(Zeichensatz.GetString(NameBytes, 0, NameLaenge))
                     Array.Copy(NameBytes, 0, FeldDaten, 0, NameLaenge)
                     FeldDaten(cNameLaenge) = CByte(Asc(Feld.Typzeichen))
                     FeldDaten(16) = Feld.Laenge
@@ -452,7 +469,8 @@ Public Class Sachfeld : Inherits System.Data.DataColumn
             Case Else
                 Me._Feldart = clsFunctions.eShapeFieldType.StringField
                 If Spalte.MaxLength > 0 AndAlso Spalte.MaxLength <= 254 Then Me._Laenge = CByte(Spalte.MaxLength) Else Me._Laenge = 254
-                Me.MaxLength = Me._Laenge
+                ' A date or other column keeps its type, which takes no MaxLength.
+                If Me.DataType Is GetType(String) Then Me.MaxLength = Me._Laenge
         End Select
     End Sub
 
@@ -569,8 +587,8 @@ Public Class Shapeablage
             TempFilename = TempPath & TempFilename
             ' The set is first saved to a local temporary file and then moved to the target.
             Satz.SpeichereAls(TempFilename, True)
-            clsFunctions.DeleteShapeFile(Dateiname)
             If Not System.IO.File.Exists(TempFilename) Then Return False
+            clsFunctions.DeleteShapeFile(Dateiname)
             If Not clsFunctions.MoveShapeFile(TempFilename, Dateiname) Then Return False
             Satz.Dateiname = Dateiname
         Else

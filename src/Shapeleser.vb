@@ -67,6 +67,10 @@ Friend Class Shapeleser
             ' Rows are removed from the end until the table holds exactly one row per geometry.
             Ausgabe.Sachdaten.Rows.RemoveAt(Ausgabe.Sachdaten.Rows.Count - 1)
         End While
+        ' Objects whose .dbf record is flagged as deleted go with their row.
+        For i As Integer = Ausgabe.Objekte.Count - 1 To 0 Step -1
+            If Ausgabe.Objekte(i).Datenzeile.RowState = DataRowState.Deleted Then Ausgabe.Entferne(i)
+        Next
 
         ' The extent is recomputed after all objects are added, because the header bounds are
         ' ignored.
@@ -221,6 +225,8 @@ Friend Class Shapeleser
                  Shapeformtyp.LinienzugZ,
                  Shapeformtyp.LinienzugM
                 Dim Teile = LiesTeile(Leser)
+                ' A part of a single point makes no line and is dropped.
+                Teile.RemoveAll(Function(Teil) Teil.Length < 2)
                 If Teile.Count = 0 Then Return Nothing
                 If Teile.Count = 1 Then
                     Return Werk.CreateLineString(Teile(0))
@@ -388,8 +394,9 @@ Friend Class Shapeleser
         ' Jedem Loch den Außenring mit der kleinsten Fläche zuordnen, der es
         ' umschließt.
         Dim Loecher As New Dictionary(Of LinearRing, List(Of LinearRing))()
+        ' Rings with the same vertices count as one key, so they share one list instead of clashing.
         For Each Ring In Innen
-            Loecher.Add(Ring, New List(Of LinearRing)())
+            Loecher(Ring) = New List(Of LinearRing)()
         Next
         For Each Ring In Aussen
             Dim Vater As LinearRing = Nothing
@@ -413,7 +420,7 @@ Friend Class Shapeleser
                 ' Loch ohne umschließenden Außenring; als eigener Außenring
                 ' behandeln.
                 Innen.Add(Ring)
-                Loecher.Add(Ring, New List(Of LinearRing)())
+                Loecher(Ring) = New List(Of LinearRing)()
             End If
         Next
 

@@ -1108,7 +1108,7 @@ Public Class clsCoordinateSystems
         If sPath.Trim = "" Then Return 0
 
         If Path.GetExtension(sPath).ToLower <> ".prj" Then
-            sPath = Path.GetDirectoryName(sPath) & "\" & Path.GetFileNameWithoutExtension(sPath) & ".prj"
+            sPath = Path.ChangeExtension(sPath, ".prj")
         End If
 
         If File.Exists(sPath) = False Then

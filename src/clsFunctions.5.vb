@@ -665,9 +665,9 @@ Partial Public Class clsFunctions
     If PlusCode.Trim.Split(" "c).Length = 0 Then Return False
 
     ' Suche am Anfang ohne weiteres Trennzeichen:
-    If Not OpenLocationCode.IsValid(PlusCode) Then Return False
+    If Not OpenLocationCode.IsValid(PlusCode.Trim.Split(" "c)(0)) Then Return False
 
-    If OpenLocationCode.IsShort(PlusCode) Then Return False
+    If OpenLocationCode.IsShort(PlusCode.Trim.Split(" "c)(0)) Then Return False
 
     Return True
 

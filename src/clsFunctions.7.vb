@@ -321,7 +321,7 @@ Partial Public Class clsFunctions
                         Sekunde += 1
                         MilliSekunde = 0
                     End If
-                    If Sekunde > 30 Then
+                    If Sekunde > 59 Then
                         Minute += 1
                         Sekunde = 0
                     End If
@@ -478,7 +478,7 @@ Partial Public Class clsFunctions
     ''' negative result. Millisekunde is in sixtieths of a second. Example: 48, 8, 15, 0 gives
     ''' 48.1375.
     ''' </summary>
-    Public Shared Function Grad2Dezimalgrad(Grad As Double, Optional Minute As Double = 0.0, Optional Sekunde As Double = 0.0, Optional Millisekunde As Double = 10.0) As Double
+    Public Shared Function Grad2Dezimalgrad(Grad As Double, Optional Minute As Double = 0.0, Optional Sekunde As Double = 0.0, Optional Millisekunde As Double = 0.0) As Double
         Dim IsNegative As Boolean = False
 
         If Grad < 0 Then IsNegative = True

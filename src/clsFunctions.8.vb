@@ -196,7 +196,7 @@ Partial Public Class clsFunctions
                 Dim SArray As String() = S.Split("-"c)
                 If SArray.Length > 2 Then
                     If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        Y = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 10)
+                        Y = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
                         ' A southern value over 90 becomes 9999 and is then negated to -9999.
                         ' The final check therefore treats it as not found and returns False.
                         If Y > 90.0F Then
@@ -222,7 +222,7 @@ Partial Public Class clsFunctions
                 Dim SArray As String() = S.Split("-"c)
                 If SArray.Length > 2 Then
                     If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        Y = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 10)
+                        Y = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
                         ' A northern value over 90 is turned into the not-found marker, so the
                         ' final check rejects it.
                         If Y > 90.0F Then
@@ -245,7 +245,7 @@ Partial Public Class clsFunctions
                 Dim SArray As String() = S.Split("-"c)
                 If SArray.Length > 2 Then
                     If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        X = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 10)
+                        X = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
                         If X > 180.0F Then
                             X = 9999
                         End If
@@ -268,7 +268,7 @@ Partial Public Class clsFunctions
                 Dim SArray As String() = S.Split("-"c)
                 If SArray.Length > 2 Then
                     If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        X = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 10)
+                        X = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
                         If X > 180.0F Then
                             X = -9999
                         End If
@@ -289,7 +289,7 @@ Partial Public Class clsFunctions
                 Dim SArray As String() = S.Split("-"c)
                 If SArray.Length > 2 Then
                     If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        X = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 10)
+                        X = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
                         If X > 180.0F Then
                             X = -9999
                         End If

@@ -525,9 +525,9 @@ Public Class clsProjection
 		' the loop runs over PointsX only. PointsZ is never read.
 		If PointsX.Length = 0 OrElse PointsY.Length = 0 Then Return True
 
-		' The result becomes True once any single point converts. Points that fail keep their
-		' source values, so a True result can hold a mix of both systems.
-		Dim ReturnBoolean As Boolean = False
+		' The result is True only when every point converts. Points that fail keep their
+		' source values.
+		Dim ReturnBoolean As Boolean = True
 
 		For c As Integer = 0 To PointsX.Length - 1
 
@@ -540,7 +540,9 @@ Public Class clsProjection
 				PointsX(c) = puffer
 				PointsY(c) = puffer2
 
-				ReturnBoolean = True
+			Else
+
+				ReturnBoolean = False
 
 			End If
 

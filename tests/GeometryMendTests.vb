@@ -20,6 +20,16 @@ Public Class GeometryMendTests
         Assert.StartsWith("49° 00' ", clsFunctions.Dezimalgrad2GradString(-48.99999, clsFunctions.eNotationGeographischeKoordinaten.Grad_Minute_DezimalSekunde, True, True))
     End Sub
 
+    ' Left-out sixtieths add nothing, also to a text read; rounded decimal seconds of 31 to 59 stay in their minute.
+    <Fact>
+    Public Sub GradOhneSechzigstelUndGerundeteSekunden()
+        Assert.Equal(48.1375, clsFunctions.Grad2Dezimalgrad(48, 8, 15), 12)
+        Dim X, Y As Double
+        Assert.True(clsFunctions.String2Dezimalgrad("N52°00'07'' E9°00'07''", X, Y))
+        Assert.Equal({9.0019, 52.0019}, {X, Y})
+        Assert.Equal("52° 22' 32.00000'' N", clsFunctions.Dezimalgrad2GradString(52.3755, clsFunctions.eNotationGeographischeKoordinaten.Grad_Minute_DezimalSekunde, True, True).Replace(",", "."))
+    End Sub
+
     <Fact>
     Public Sub GenauerTrefferAufStuetzpunkt()
         Dim Linie = Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(10, 0), New Coordinate(20, 0)})

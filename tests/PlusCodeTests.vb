@@ -5,6 +5,8 @@ Public Class PlusCodeTests
         Dim oFunctions As New clsFunctions()
         Dim sCode As String = oFunctions.GooglePlus_Encode(9.7318, 52.3756)
         Dim oPunkt As Coordinate = oFunctions.GooglePlus_DecodeToCoordinate(sCode)
+        ' A place name after the code is ignored.
+        Assert.Equal(oPunkt, oFunctions.GooglePlus_DecodeToCoordinate(sCode & " Hannover"))
         ' The centre of a cell of 1/8000 degree lies at most half a cell away.
         Assert.InRange(oPunkt.X, 9.7318 - 1 / 16000, 9.7318 + 1 / 16000)
         Assert.InRange(oPunkt.Y, 52.3756 - 1 / 16000, 52.3756 + 1 / 16000)

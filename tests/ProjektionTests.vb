@@ -180,6 +180,10 @@ Public Class ProjektionTests
         Y = 10000000
         Assert.False(Projektion.ProjectPointUngerundet(X, Y, 6933, 4326))
         Assert.Equal(10000000, Y)
+        ' A geometry with one point off the map fails as a whole.
+        Dim Linie As Geometry = New GeometryFactory().CreateLineString({New Coordinate(1000000, 1000000), New Coordinate(0, 10000000)})
+        Assert.False(Projektion.ProjectGeometry(Linie, 6933, 4326))
+        Assert.Equal(1000000, Linie.Coordinates(0).X)
     End Sub
 
 End Class

@@ -75,4 +75,61 @@ Public Class ShapeMendTests
         Assert.Equal("A", Ebene.Markierungen(0).Hinweis)
     End Sub
 
+    ' Two equal rings in one record become two parts; a single-point part of a line is dropped.
+    <Fact>
+    Public Sub GleicheRingeUndEinzelpunktTeil()
+        Dim Ordner As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Try
+            Dim Fabrik As New GeometryFactory()
+            Dim Quadrat = CType(Fabrik.ToGeometry(New Envelope(0, 1, 0, 1)), Polygon)
+            Dim Flaechen As New Vektorsatz()
+            Flaechen.Hinzufuegen(Fabrik.CreateMultiPolygon({Quadrat, Quadrat.Copy()}))
+            Flaechen.SpeichereAls(Path.Combine(Ordner, "f.shp"))
+            Assert.Equal(2, clsFunctions.OpenShapeFile(Path.Combine(Ordner, "f.shp"))(0).Geometrie.NumGeometries)
+
+            Dim Linien As New Vektorsatz()
+            Linien.Hinzufuegen(Fabrik.CreateMultiLineString({Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(1, 1)}), Fabrik.CreateLineString({New Coordinate(5, 5), New Coordinate(6, 6)})}))
+            Linien.SpeichereAls(Path.Combine(Ordner, "l.shp"))
+            ' The second part now starts at the last point: parts of 3 points and of 1 point.
+            Dim Bytes = File.ReadAllBytes(Path.Combine(Ordner, "l.shp"))
+            Bytes(156) = 3
+            File.WriteAllBytes(Path.Combine(Ordner, "l.shp"), Bytes)
+            Assert.Equal(3, clsFunctions.OpenShapeFile(Path.Combine(Ordner, "l.shp"))(0).Geometrie.NumPoints)
+        Finally
+            Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+    ' A record flagged as deleted goes with its geometry; names alike in their first ten letters stay apart;
+    ' a date column becomes a text field.
+    <Fact>
+    Public Sub GeloeschterSatzLangeNamenUndDatumsspalte()
+        Dim Ordner As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim Pfad As String = Path.Combine(Ordner, "a.shp")
+        Try
+            Punkte("A", "B").SpeichereAls(Pfad)
+            Dim Bytes = File.ReadAllBytes(Path.ChangeExtension(Pfad, ".dbf"))
+            Bytes(BitConverter.ToUInt16(Bytes, 8)) = AscW("*"c)
+            File.WriteAllBytes(Path.ChangeExtension(Pfad, ".dbf"), Bytes)
+            Dim Gelesen As Vektorsatz = clsFunctions.OpenShapeFile(Pfad)
+            Assert.Equal(1, Gelesen.Anzahl)
+            Assert.True(Gelesen.IstStimmig())
+            Assert.Equal(1.0, Gelesen(0).Geometrie.Coordinate.X)
+            Assert.Equal("B", Gelesen(0).Wert("NAME"))
+
+            Dim Satz As New Vektorsatz(Geometrieart.Punkt)
+            Satz.FeldAnlegen("LANGERNAME1", clsFunctions.eShapeFieldType.StringField, 5)
+            Satz.FeldAnlegen("LANGERNAME2", clsFunctions.eShapeFieldType.StringField, 5)
+            Satz.Sachdaten.Columns.Add(New Sachfeld(New DataColumn("AM", GetType(Date))))
+            Satz.Hinzufuegen(New GeometryFactory().CreatePoint(New Coordinate(1, 2)), {"eins", "zwei", New Date(2024, 1, 31)})
+            Satz.SpeichereAls(Pfad)
+            Gelesen = clsFunctions.OpenShapeFile(Pfad)
+            Assert.Equal({"LANGERNAME", "LANGERNA_2", "AM"}, Gelesen.Sachdaten.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+            Assert.Equal({"eins", "zwei"}, Gelesen(0).Datenzeile.ItemArray.Take(2).Cast(Of String))
+            Assert.StartsWith("01/31/2024", Gelesen(0).Wert("AM"))
+        Finally
+            Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
 End Class
