@@ -25,7 +25,7 @@ Partial Public Class clsFunctions
         Dim InterSection As Geometry
         Dim PreparedGeom As IPreparedGeometry
         Dim Text As New System.Text.StringBuilder
-        Dim Op1 As String, Op2 As String
+        Dim OpX As String, OpY As String
         Dim x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer
         Dim max As Integer = 0
 
@@ -72,9 +72,9 @@ Partial Public Class clsFunctions
                 ' Upper bounds are exclusive so that a point on a shared cell border is matched by
                 ' one cell only. The last column and the last row use <= so that points on the
                 ' outer grid edge are not lost.
-                Op1 = " < " : Op2 = " < "
-                If x = x2 - Delta Then Op1 = " <= "
-                If y = y2 - Delta Then Op2 = " <= "
+                OpX = " < " : OpY = " < "
+                If x = x2 - Delta Then OpX = " <= "
+                If y = y2 - Delta Then OpY = " <= "
 
                 ' The ring is closed by repeating the first corner as the fifth point.
                 koord(0) = New Coordinate(x, y)
@@ -105,8 +105,8 @@ Partial Public Class clsFunctions
                     ' ToString uses the current culture, which may write a decimal comma, but SQL
                     ' needs a point. Example: 7.25 becomes "7,25" under a German culture and is
                     ' turned back into "7.25".
-                    Text.Append("xWGS84 >= " & x.ToString.Replace(",", ".") & " AND xWGS84 " & Op1 & (x + Delta).ToString.Replace(",", ".") & " AND ")
-                    Text.Append("yWGS84 >= " & y.ToString.Replace(",", ".") & " AND yWGS84 " & Op2 & (y + Delta).ToString.Replace(",", "."))
+                    Text.Append("xWGS84 >= " & x.ToString.Replace(",", ".") & " AND xWGS84 " & OpX & (x + Delta).ToString.Replace(",", ".") & " AND ")
+                    Text.Append("yWGS84 >= " & y.ToString.Replace(",", ".") & " AND yWGS84 " & OpY & (y + Delta).ToString.Replace(",", "."))
                     Text.Append(")")
                     ' The extra condition is wrapped in parentheses so that an OR inside it cannot
                     ' bind to the box conditions. Blank or whitespace-only clauses are left out.
@@ -124,8 +124,8 @@ Partial Public Class clsFunctions
                         Text.Clear()
                         Text.Append("#OUTSIDE#")
                         Text.Append("(")
-                        Text.Append("xWGS84 >= " & x.ToString.Replace(",", ".") & " AND xWGS84 " & Op1 & (x + Delta).ToString.Replace(",", ".") & " AND ")
-                        Text.Append("yWGS84 >= " & y.ToString.Replace(",", ".") & " AND yWGS84 " & Op2 & (y + Delta).ToString.Replace(",", "."))
+                        Text.Append("xWGS84 >= " & x.ToString.Replace(",", ".") & " AND xWGS84 " & OpX & (x + Delta).ToString.Replace(",", ".") & " AND ")
+                        Text.Append("yWGS84 >= " & y.ToString.Replace(",", ".") & " AND yWGS84 " & OpY & (y + Delta).ToString.Replace(",", "."))
                         Text.Append(")")
                         If WhereClause.Trim <> "" Then Text.Append(" AND (" & WhereClause & ")")
                         Result.Add(Text.ToString)
@@ -248,7 +248,7 @@ Partial Public Class clsFunctions
     Private Function PolygonToLineString(ByVal Polygon As Polygon) As LineString
         ' Only the exterior ring is used and holes are dropped. The closing point stays, so the
         ' line ends where it starts.
-        Return Factory.CreateLineString(CType(Polygon, Polygon).ExteriorRing.Coordinates)
+        Return Factory.CreateLineString(Polygon.ExteriorRing.Coordinates)
     End Function
 
     ''' <summary>

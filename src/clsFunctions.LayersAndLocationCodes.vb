@@ -52,15 +52,15 @@ Partial Public Class clsFunctions
 
         ' Without a key field the Tag is the label text. With one, it is the raw value of the key
         ' field.
-        Dim oName As Object = oBeschriftung
+        Dim oBezug As Object = oBeschriftung
         If oKennfeld Then
-          oName = Eintrag.Datenzeile(Kennfeld)
+          oBezug = Eintrag.Datenzeile(Kennfeld)
         End If
 
         TrageEin(mKartenebene,
                  Eintrag.Geometrie,
                  oBeschriftung,
-                 oName,
+                 oBezug,
                  Linienfarbe,
                  Linienstaerke,
                  Fuellfarbe)
@@ -220,7 +220,7 @@ Partial Public Class clsFunctions
         End If
 
         If FieldLength > 0 Then
-          GetShapeField.Laenge = CType(FieldLength, Byte)
+          GetShapeField.Laenge = FieldLength
         Else
           GetShapeField.Laenge = 20
         End If
@@ -235,7 +235,7 @@ Partial Public Class clsFunctions
         GetShapeField.Nachkommastellen = 0
 
         If FieldLength > 0 Then
-          GetShapeField.Laenge = CType(FieldLength, Byte)
+          GetShapeField.Laenge = FieldLength
         Else
           GetShapeField.Laenge = 20
         End If
@@ -247,7 +247,7 @@ Partial Public Class clsFunctions
         GetShapeField.AllowDBNull = True
 
         If FieldLength > 0 Then
-          GetShapeField.Laenge = CType(FieldLength, Byte)
+          GetShapeField.Laenge = FieldLength
           GetShapeField.MaxLength = CType(FieldLength, Integer)
         Else
           ' 254 is the widest character field a dBASE table allows.
@@ -269,32 +269,30 @@ Partial Public Class clsFunctions
                                           ByVal LineLength As Double,
                                           ByVal PointLength As Double) As Coordinate
 
-    Dim oStartX, oStartY, oEndX, oEndY, oX As Double
+    Dim oStartX, oStartY, oEndX, oEndY, oAbstand As Double
     Dim oY As Double
 
     ' The end with the smaller X becomes the start. The distance is then measured from the other
-    ' end: LineLength 10 and PointLength 3 give oX = 7. LineLength must not be zero.
+    ' end: LineLength 10 and PointLength 3 give oAbstand = 7. LineLength must not be zero.
     If PointStart.X < PointEnd.X Then
       oStartX = PointStart.X
       oStartY = PointStart.Y
       oEndX = PointEnd.X
       oEndY = PointEnd.Y
-      oX = PointLength
+      oAbstand = PointLength
     Else
       oStartX = PointEnd.X
       oStartY = PointEnd.Y
       oEndX = PointStart.X
       oEndY = PointStart.Y
-      oX = LineLength - PointLength
+      oAbstand = LineLength - PointLength
     End If
 
     Dim oSeitenlaenge_x As Double = oEndX - oStartX
     oSeitenlaenge_x = oSeitenlaenge_x / LineLength
-    oSeitenlaenge_x = oSeitenlaenge_x * oX
+    oSeitenlaenge_x = oSeitenlaenge_x * oAbstand
 
-    Dim oSeitenlaenge_y As Double = oX
-
-    oY = ((oSeitenlaenge_y * oSeitenlaenge_y) - (oSeitenlaenge_x * oSeitenlaenge_x))
+    oY = ((oAbstand * oAbstand) - (oSeitenlaenge_x * oSeitenlaenge_x))
     oY = System.Math.Sqrt(System.Math.Abs(oY))
 
     If oEndY < oStartY Then
@@ -514,15 +512,15 @@ Partial Public Class clsFunctions
 
     Dim mErgebnis As String = ""
 
-    Dim oHinweis As String
+    Dim oAdresse As String
 
     If MapCode_NationalContext.Trim = "" Then
-      oHinweis = "https://api.mapcode.com/mapcode/coords/" & MapCode
+      oAdresse = "https://api.mapcode.com/mapcode/coords/" & MapCode
     Else
-      oHinweis = "https://api.mapcode.com/mapcode/coords/" & MapCode & "?context=" & MapCode_NationalContext
+      oAdresse = "https://api.mapcode.com/mapcode/coords/" & MapCode & "?context=" & MapCode_NationalContext
     End If
 
-    mErgebnis = HoleDienstantwort(oHinweis, Proxy)
+    mErgebnis = HoleDienstantwort(oAdresse, Proxy)
 
     If mErgebnis Is Nothing Then Return Nothing
 

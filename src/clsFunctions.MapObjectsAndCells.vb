@@ -61,7 +61,7 @@ Partial Public Class clsFunctions
         Dim Ergebnis As New Vieleck(AlsPunkte(oPolygon.ExteriorRing.Coordinates), Name)
 
         For i = 0 To oPolygon.Holes.Length - 1
-            Ergebnis.Loecher.Add(AlsPunkte(CType(oPolygon.Holes(i), LineString).Coordinates))
+            Ergebnis.Loecher.Add(AlsPunkte(oPolygon.Holes(i).Coordinates))
         Next
 
         Ergebnis.Tag = Tag
@@ -114,10 +114,10 @@ Partial Public Class clsFunctions
 
         Dim oEPSG As Integer = 0
         Dim Ergebnis As New List(Of Integer)
-        Dim LastLAEAMin As Integer = 0
-        Dim LastLAEAMax As Integer = 0
-        Dim eLast As Integer = 0
-        Dim nLast As Integer = 0
+        Dim eMin As Integer = 0
+        Dim eMax As Integer = 0
+        Dim nMax As Integer = 0
+        Dim nMin As Integer = 0
         Dim LAEACode As Integer = 0
         Dim e As Integer = 0
         Dim n As Integer = 0
@@ -137,10 +137,10 @@ Partial Public Class clsFunctions
             n = LAEACode.ToString.Substring(5)
         End If
 
-        LastLAEAMin = e
-        LastLAEAMax = e
-        nLast = n
-        eLast = n
+        eMin = e
+        eMax = e
+        nMin = n
+        nMax = n
 
         '2. Eckpunkt
         x = xMin
@@ -156,10 +156,10 @@ Partial Public Class clsFunctions
             n = LAEACode.ToString.Substring(5)
         End If
 
-        If e < LastLAEAMin Then LastLAEAMin = e
-        If n < nLast Then nLast = n
-        If e > LastLAEAMax Then LastLAEAMax = e
-        If n > eLast Then eLast = n
+        If e < eMin Then eMin = e
+        If n < nMin Then nMin = n
+        If e > eMax Then eMax = e
+        If n > nMax Then nMax = n
 
         '3. Eckpunkt
         x = xMax
@@ -177,10 +177,10 @@ Partial Public Class clsFunctions
             n = LAEACode.ToString.Substring(5)
         End If
 
-        If e < LastLAEAMin Then LastLAEAMin = e
-        If n < nLast Then nLast = n
-        If e > LastLAEAMax Then LastLAEAMax = e
-        If n > eLast Then eLast = n
+        If e < eMin Then eMin = e
+        If n < nMin Then nMin = n
+        If e > eMax Then eMax = e
+        If n > nMax Then nMax = n
 
 
         '4. Eckpunkt
@@ -197,18 +197,18 @@ Partial Public Class clsFunctions
             n = LAEACode.ToString.Substring(5)
         End If
 
-        If e < LastLAEAMin Then LastLAEAMin = e
-        If n < nLast Then nLast = n
-        If e > LastLAEAMax Then LastLAEAMax = e
-        If n > eLast Then eLast = n
+        If e < eMin Then eMin = e
+        If n < nMin Then nMin = n
+        If e > eMax Then eMax = e
+        If n > nMax Then nMax = n
 
-        If ((LastLAEAMax - LastLAEAMin) * (eLast - nLast)) > 3000 Then
+        If ((eMax - eMin) * (nMax - nMin)) > 3000 Then
             Return Ergebnis
         End If
 
 
-        For iEast = LastLAEAMin To LastLAEAMax
-            For iNorth = nLast To eLast
+        For iEast = eMin To eMax
+            For iNorth = nMin To nMax
                 Ergebnis.Add(100000000 + iEast * 10000 + iNorth)
             Next
         Next
@@ -221,10 +221,10 @@ Partial Public Class clsFunctions
 
         Dim oEPSG As Integer = 0
         Dim Ergebnis As New List(Of Integer)
-        Dim LastLAEAMin As Integer = 0
-        Dim LastLAEAMax As Integer = 0
-        Dim eLast As Integer = 0
-        Dim nLast As Integer = 0
+        Dim eMin As Integer = 0
+        Dim eMax As Integer = 0
+        Dim nMax As Integer = 0
+        Dim nMin As Integer = 0
         Dim LAEACode As Integer = 0
         Dim e As Integer = 0
         Dim n As Integer = 0
@@ -244,10 +244,10 @@ Partial Public Class clsFunctions
             n = LAEACode.ToString.Substring(5)
         End If
 
-        LastLAEAMin = e
-        LastLAEAMax = e
-        nLast = n
-        eLast = n
+        eMin = e
+        eMax = e
+        nMin = n
+        nMax = n
 
         '2. Eckpunkt
         x = xMin
@@ -263,10 +263,10 @@ Partial Public Class clsFunctions
             n = LAEACode.ToString.Substring(5)
         End If
 
-        If e < LastLAEAMin Then LastLAEAMin = e
-        If n < nLast Then nLast = n
-        If e > LastLAEAMax Then LastLAEAMax = e
-        If n > eLast Then eLast = n
+        If e < eMin Then eMin = e
+        If n < nMin Then nMin = n
+        If e > eMax Then eMax = e
+        If n > nMax Then nMax = n
 
         '3. Eckpunkt
         x = xMax
@@ -284,10 +284,10 @@ Partial Public Class clsFunctions
             n = LAEACode.ToString.Substring(5)
         End If
 
-        If e < LastLAEAMin Then LastLAEAMin = e
-        If n < nLast Then nLast = n
-        If e > LastLAEAMax Then LastLAEAMax = e
-        If n > eLast Then eLast = n
+        If e < eMin Then eMin = e
+        If n < nMin Then nMin = n
+        If e > eMax Then eMax = e
+        If n > nMax Then nMax = n
 
 
         '4. Eckpunkt
@@ -305,18 +305,18 @@ Partial Public Class clsFunctions
             n = LAEACode.ToString.Substring(5)
         End If
 
-        If e < LastLAEAMin Then LastLAEAMin = e
-        If n < nLast Then nLast = n
-        If e > LastLAEAMax Then LastLAEAMax = e
-        If n > eLast Then eLast = n
+        If e < eMin Then eMin = e
+        If n < nMin Then nMin = n
+        If e > eMax Then eMax = e
+        If n > nMax Then nMax = n
 
-        If ((LastLAEAMax - LastLAEAMin) * (eLast - nLast)) > 3000 Then
+        If ((eMax - eMin) * (nMax - nMin)) > 3000 Then
             Return Ergebnis
         End If
 
 
-        For iEast = LastLAEAMin To LastLAEAMax
-            For iNorth = nLast To eLast
+        For iEast = eMin To eMax
+            For iNorth = nMin To nMax
                 Ergebnis.Add(10000000 + iEast * 1000 + iNorth)
             Next
         Next
@@ -330,10 +330,10 @@ Partial Public Class clsFunctions
 
         Dim oEPSG As Integer = 0
         Dim Ergebnis As New List(Of Integer)
-        Dim LastTKMin As Integer = 0
-        Dim LastTKMax As Integer = 0
-        Dim eLast As Integer = 0
-        Dim nLast As Integer = 0
+        Dim eMin As Integer = 0
+        Dim eMax As Integer = 0
+        Dim nMax As Integer = 0
+        Dim nMin As Integer = 0
         Dim TK25Code As Integer = 0
         Dim e As Integer = 0
         Dim n As Integer = 0
@@ -357,10 +357,10 @@ Partial Public Class clsFunctions
             e = TK25Code.ToString.Substring(2)
         End If
 
-        LastTKMin = e
-        LastTKMax = e
-        nLast = n
-        eLast = n
+        eMin = e
+        eMax = e
+        nMin = n
+        nMax = n
 
         '2. Eckpunkt
         x = xMin
@@ -381,10 +381,10 @@ Partial Public Class clsFunctions
             e = TK25Code.ToString.Substring(2)
         End If
 
-        If e < LastTKMin Then LastTKMin = e
-        If n < nLast Then nLast = n
-        If e > LastTKMax Then LastTKMax = e
-        If n > eLast Then eLast = n
+        If e < eMin Then eMin = e
+        If n < nMin Then nMin = n
+        If e > eMax Then eMax = e
+        If n > nMax Then nMax = n
 
 
         '3. Eckpunkt
@@ -406,10 +406,10 @@ Partial Public Class clsFunctions
             e = TK25Code.ToString.Substring(2)
         End If
 
-        If e < LastTKMin Then LastTKMin = e
-        If n < nLast Then nLast = n
-        If e > LastTKMax Then LastTKMax = e
-        If n > eLast Then eLast = n
+        If e < eMin Then eMin = e
+        If n < nMin Then nMin = n
+        If e > eMax Then eMax = e
+        If n > nMax Then nMax = n
 
         '4. Eckpunkt
         x = xMax
@@ -428,17 +428,17 @@ Partial Public Class clsFunctions
             e = TK25Code.ToString.Substring(2)
         End If
 
-        If e < LastTKMin Then LastTKMin = e
-        If n < nLast Then nLast = n
-        If e > LastTKMax Then LastTKMax = e
-        If n > eLast Then eLast = n
+        If e < eMin Then eMin = e
+        If n < nMin Then nMin = n
+        If e > eMax Then eMax = e
+        If n > nMax Then nMax = n
 
-        If ((LastTKMax - LastTKMin) * (eLast - nLast)) > 2000 Then
+        If ((eMax - eMin) * (nMax - nMin)) > 2000 Then
             Return Ergebnis
         End If
 
-        For iEast = LastTKMin To LastTKMax
-            For iNorth = nLast To eLast
+        For iEast = eMin To eMax
+            For iNorth = nMin To nMax
                 Ergebnis.Add(iNorth * 100 + iEast)
             Next iNorth
         Next

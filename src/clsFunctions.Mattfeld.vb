@@ -72,10 +72,10 @@ Partial Public Class clsFunctions
 				Case "A", "B", "C", "D", "E", "F", "G", "H", "J", "K", "L", "M"
 					' An uppercase column letter closes the previous cell and starts a new
 					' one.
-					Dim r As udtMattfeldItem 'ex "kC" oder "ByC f"
-					r = Me.GetMattfeldItem(TextItem_Spalte_Main, TextItem_Zeile_Main, TextItem_Spalte_Child, TextItem_Zeile_Child)
+					Dim oZelle As udtMattfeldItem 'ex "kC" oder "ByC f"
+					oZelle = Me.GetMattfeldItem(TextItem_Spalte_Main, TextItem_Zeile_Main, TextItem_Spalte_Child, TextItem_Zeile_Child)
 					' Cells without both a main column and a main row are dropped silently.
-					If r.IsValid Then result.Add(r)
+					If oZelle.IsValid Then result.Add(oZelle)
 
 					TextItem_Spalte_Main = curChar
 					TextItem_Zeile_Main = ""
@@ -109,9 +109,9 @@ Partial Public Class clsFunctions
 		Loop
 
 		' The last cell has no column letter after it to close it, so it is closed here.
-		Dim w As udtMattfeldItem 'ex "kC" oder "ByC f"
-		w = Me.GetMattfeldItem(TextItem_Spalte_Main, TextItem_Zeile_Main, TextItem_Spalte_Child, TextItem_Zeile_Child)
-		If w.IsValid Then result.Add(w)
+		Dim oLetzteZelle As udtMattfeldItem 'ex "kC" oder "ByC f"
+		oLetzteZelle = Me.GetMattfeldItem(TextItem_Spalte_Main, TextItem_Zeile_Main, TextItem_Spalte_Child, TextItem_Zeile_Child)
+		If oLetzteZelle.IsValid Then result.Add(oLetzteZelle)
 
 		Return result
 	End Function

@@ -112,11 +112,11 @@ Partial Public Class clsFunctions
 
     Public Shared Function GetMapProviderURLFormatOverlay(ByVal oMapProvider As WebTileProvider) As String
 
-        Dim OKP As NummernKachelProvider = TryCast(oMapProvider, NummernKachelProvider)
+        Dim NKP As NummernKachelProvider = TryCast(oMapProvider, NummernKachelProvider)
         ' Only numbered providers have an overlay pattern. All other types, and Nothing, give
         ' "".
-        If OKP Is Nothing Then Return ""
-        Return LesbaresNummernmuster(OKP.MusterOberhalb)
+        If NKP Is Nothing Then Return ""
+        Return LesbaresNummernmuster(NKP.MusterOberhalb)
 
     End Function
 
@@ -243,7 +243,7 @@ Partial Public Class clsFunctions
     ''' <remarks></remarks>
     Public Function GetClosestPoint(Geometry As Geometry, Point As Coordinate) As Coordinate
         'Wenn der Punkt in der Geometry liegt, sich selber zurückgeben
-        Dim x As Coordinate
+        Dim oLinienPunkt As Coordinate
         'Vergleichsergebnis (projizierte Koordinaten, außerhalb von ±180/±90, in der Ebene gemessen)
         Dim dLength As Double
         'Zielausgabepunkt (nächst gelegener Punkt)
@@ -255,11 +255,11 @@ Partial Public Class clsFunctions
         ElseIf TypeOf Geometry Is MultiLineString Then
             For i As Integer = 0 To Geometry.NumGeometries - 1
                 'Durchlaufe alle Koordinaten des Geometries
-                x = NaechsterPunktAufLinie(CType(Geometry.GetGeometryN(i), LineString), Point)
-                dLength = If(Math.Abs(Point.X) > 180 Or Math.Abs(Point.Y) > 90, x.Distance(Point), GetLengthFromWGS84(x.X, x.Y, Point.X, Point.Y))
+                oLinienPunkt = NaechsterPunktAufLinie(CType(Geometry.GetGeometryN(i), LineString), Point)
+                dLength = If(Math.Abs(Point.X) > 180 Or Math.Abs(Point.Y) > 90, oLinienPunkt.Distance(Point), GetLengthFromWGS84(oLinienPunkt.X, oLinienPunkt.Y, Point.X, Point.Y))
                 'bei der ersten Koordinate, oder wenn der neue Abstand geringer als der alte ist, ersetze durch die Neue
                 If dLastLength = -1 Or dLength < dLastLength Then
-                    NaechsterPunkt = New Coordinate(x.X, x.Y)
+                    NaechsterPunkt = New Coordinate(oLinienPunkt.X, oLinienPunkt.Y)
                     dLastLength = dLength
                 End If
             Next i
@@ -283,12 +283,12 @@ Partial Public Class clsFunctions
                 If oPoly.Contains(Factory.CreatePoint(Point)) Then
                     Return Point
                 Else
-                    x = NaechsterPunktAufLinie(PolygonToLineString(oPoly), Point)
-                    dLength = If(Math.Abs(Point.X) > 180 Or Math.Abs(Point.Y) > 90, x.Distance(Point), GetLengthFromWGS84(x.X, x.Y, Point.X, Point.Y))
+                    oLinienPunkt = NaechsterPunktAufLinie(PolygonToLineString(oPoly), Point)
+                    dLength = If(Math.Abs(Point.X) > 180 Or Math.Abs(Point.Y) > 90, oLinienPunkt.Distance(Point), GetLengthFromWGS84(oLinienPunkt.X, oLinienPunkt.Y, Point.X, Point.Y))
                 End If
                 'bei der ersten Koordinate, oder wenn der neue Abstand geringer als der alte ist, ersetze durch die Neue
                 If dLastLength = -1 Or dLength < dLastLength Then
-                    NaechsterPunkt = New Coordinate(x.X, x.Y)
+                    NaechsterPunkt = New Coordinate(oLinienPunkt.X, oLinienPunkt.Y)
                     dLastLength = dLength
                 End If
             Next i
@@ -320,15 +320,15 @@ Partial Public Class clsFunctions
 
         If ConnectionString.Trim() = "" Then Return Nothing
 
-        Dim u As New clsUDLData
-        u.FromConnectionString(ConnectionString)
+        Dim oUDL As New clsUDLData
+        oUDL.FromConnectionString(ConnectionString)
 
         'Nur wenn der Server erreichbar ist
-        If Not IstServerErreichbar(u.HostName, ErrMsg) Then Return Nothing
+        If Not IstServerErreichbar(oUDL.HostName, ErrMsg) Then Return Nothing
 
-        Dim vConString As String = u.ConnectionString(True, False)
+        Dim vConString As String = oUDL.ConnectionString(True, False)
         'Connectiontimeout setzen, dass auch bei einem nicht richtigerweise deklarierten Server die Aktion nebenläufig funktioniert!
-        Select Case u.DBMS
+        Select Case oUDL.DBMS
             Case eDBMS.SQLServer
                 ' Adds the separator only when it is missing, so the appended keyword stays a
                 ' separate pair.
@@ -351,21 +351,21 @@ Partial Public Class clsFunctions
 
     Private Shared Function IstServerErreichbar(HostName As String, ByRef ErrMsg As String) As Boolean
 
-        Dim t As String = HostName
+        Dim sHost As String = HostName
         ' A port suffix is cut off before pinging, so "dbhost:5432" is checked as "dbhost".
-        If t.Contains(":") Then t = t.Substring(0, t.IndexOf(":", 0)).Trim
+        If sHost.Contains(":") Then sHost = sHost.Substring(0, sHost.IndexOf(":", 0)).Trim
 
         Dim ownhost As String = Dns.GetHostName().Trim.ToLower
         'Wenn das der eigene Computer ist, ist der sowieso erreichbar
-        If t.Trim.ToLower = "localhost" Then t = ownhost 'Translate localhost to hostname
+        If sHost.Trim.ToLower = "localhost" Then sHost = ownhost 'Translate localhost to hostname
         ' The own machine and an empty host name count as reachable without a ping.
-        If ownhost = t.Trim.ToLower OrElse t.Trim = "" Then Return True
+        If ownhost = sHost.Trim.ToLower OrElse sHost.Trim = "" Then Return True
         'Ping
         Try
             ' Ping waits at most 500 ms. An unresolvable host raises an exception, which is
             ' reported through ErrMsg instead of being thrown.
-            If Not New Microsoft.VisualBasic.Devices.Network().Ping(t, 500) Then
-                ErrMsg = "Die Verbindungsprüfung zum Host (" & t & ") war nicht erfolgreich."
+            If Not New Microsoft.VisualBasic.Devices.Network().Ping(sHost, 500) Then
+                ErrMsg = "Die Verbindungsprüfung zum Host (" & sHost & ") war nicht erfolgreich."
                 Return False
             End If
         Catch ex As Exception
@@ -439,7 +439,7 @@ Partial Public Class clsFunctions
         If ZoomLevel > 18 Then ZoomLevel = 18
         ' A decimal comma from German number formatting is turned into a dot. Latitude (y)
         ' comes before longitude (x). IIf returns Object, hence the ToString.
-        Return "https://www.google.com/maps?q=" & yWGS84.ToString.Replace(",", ".") & "," & xWGS84.ToString.Replace(",", ".") & "&z=" & ZoomLevel & IIf(UseSatelit, "&t=k", "").ToString
+        Return "https://www.google.com/maps?q=" & yWGS84.Replace(",", ".") & "," & xWGS84.Replace(",", ".") & "&z=" & ZoomLevel & IIf(UseSatelit, "&t=k", "").ToString
     End Function
 
     ''' <summary>
@@ -456,8 +456,8 @@ Partial Public Class clsFunctions
         If ZoomLevel > 18 Then ZoomLevel = 18
         ' Bing separates latitude and longitude with "~" in cp and with "_" in sp. Only spaces
         ' in the caption are encoded.
-        Return "https://www.bing.com/maps/?cp=" & yWGS84.ToString.Replace(",", ".") & "~" & xWGS84.ToString.Replace(",", ".") & "&lvl=" & ZoomLevel & "&style=" & IIf(UseSatelit, "h", "r").ToString _
-            & "&sp=point." & yWGS84.ToString.Replace(",", ".") & "_" & xWGS84.ToString.Replace(",", ".") & "_" & PointCaption.Replace(" ", "%20")
+        Return "https://www.bing.com/maps/?cp=" & yWGS84.Replace(",", ".") & "~" & xWGS84.Replace(",", ".") & "&lvl=" & ZoomLevel & "&style=" & IIf(UseSatelit, "h", "r").ToString _
+            & "&sp=point." & yWGS84.Replace(",", ".") & "_" & xWGS84.Replace(",", ".") & "_" & PointCaption.Replace(" ", "%20")
     End Function
 
     ''' <summary>
@@ -472,8 +472,8 @@ Partial Public Class clsFunctions
         If ZoomLevel > 18 Then ZoomLevel = 18
         ' The zoom and position are written both as query parameters and in the "#map="
         ' fragment.
-        Return "https://www.openstreetmap.org/?mlat=" & yWGS84.ToString.Replace(",", ".") & "&mlon=" & xWGS84.ToString.Replace(",", ".") & "&zoom=" & ZoomLevel & "#map=" & ZoomLevel _
-            & "/" & yWGS84.ToString.Replace(",", ".") & "/" & xWGS84.ToString.Replace(",", ".")
+        Return "https://www.openstreetmap.org/?mlat=" & yWGS84.Replace(",", ".") & "&mlon=" & xWGS84.Replace(",", ".") & "&zoom=" & ZoomLevel & "#map=" & ZoomLevel _
+            & "/" & yWGS84.Replace(",", ".") & "/" & xWGS84.Replace(",", ".")
     End Function
 
 #End Region
