@@ -39,31 +39,31 @@ Partial Public Class clsData
         ' A zero result also means no object or no stored geometry, so it cannot be told apart
         ' from touching.
         If Objekt Is Nothing Then Return 0
-        Dim indexierungserkenner As IndexedFacetDistance = Nothing
+        Dim abstandsIndex As IndexedFacetDistance = Nothing
         SyncLock _Sperre
-            If Not _Abstaende.TryGetValue(Type, indexierungserkenner) Then
+            If Not _Abstaende.TryGetValue(Type, abstandsIndex) Then
                 Dim geometrie As Geometry = Gehalten(Type)
                 If geometrie Is Nothing Then Return 0
-                indexierungserkenner = New IndexedFacetDistance(geometrie)
-                _Abstaende(Type) = indexierungserkenner
+                abstandsIndex = New IndexedFacetDistance(geometrie)
+                _Abstaende(Type) = abstandsIndex
             End If
         End SyncLock
         ' The facet index measures to the boundary only, so an object that meets the area gets 0 first.
         If Schneidet(Type, Objekt) Then Return 0
-        Return indexierungserkenner.Distance(Objekt)
+        Return abstandsIndex.Distance(Objekt)
     End Function
 
     Private Function Vorbereitet(ByVal Type As eGeometrys) As IPreparedGeometry
-        Dim vorgeherteGeometrie As IPreparedGeometry = Nothing
+        Dim vorbereiteteGeometrie As IPreparedGeometry = Nothing
         SyncLock _Sperre
-            If Not _Vorbereitet.TryGetValue(Type, vorgeherteGeometrie) Then
+            If Not _Vorbereitet.TryGetValue(Type, vorbereiteteGeometrie) Then
                 Dim geometrie As Geometry = Gehalten(Type)
                 If geometrie Is Nothing Then Return Nothing
-                vorgeherteGeometrie = PreparedGeometryFactory.Prepare(geometrie)
-                _Vorbereitet(Type) = vorgeherteGeometrie
+                vorbereiteteGeometrie = PreparedGeometryFactory.Prepare(geometrie)
+                _Vorbereitet(Type) = vorbereiteteGeometrie
             End If
         End SyncLock
-        Return vorgeherteGeometrie
+        Return vorbereiteteGeometrie
     End Function
 
     ''' <summary>

@@ -11,12 +11,12 @@ Partial Public Class clsFunctions
     Private Function GetCenterFromLineString(LineString As LineString) As NetTopologySuite.Geometries.Coordinate
         Dim oList As New List(Of NetTopologySuite.Geometries.Coordinate)
         Dim oLength As Double = 0
-        Dim oMyLength As Double = 0
+        Dim oHalfLength As Double = 0
         Dim oTempLine As NetTopologySuite.Geometries.LineString
 
         ' This is the target distance from the start of the line. Example: segments of 3 and 5
         ' units give 8, half is 4, so the point lies 1 unit into the second segment.
-        oMyLength = LineString.Length / 2.0
+        oHalfLength = LineString.Length / 2.0
 
         For i = 0 To LineString.Coordinates.Length - 2
             oList.Clear()
@@ -29,8 +29,8 @@ Partial Public Class clsFunctions
             oLength = oSum + oTempLine.Length
 
             ' A half length that lands exactly on a vertex ends the segment before it.
-            If oSum < oMyLength And oLength >= oMyLength Then
-                Dim oTempPunkt = GetPointInLineByLength(LineString.Coordinates(i), LineString.Coordinates(i + 1), oTempLine.Length, oMyLength - oSum)
+            If oSum < oHalfLength And oLength >= oHalfLength Then
+                Dim oTempPunkt = GetPointInLineByLength(LineString.Coordinates(i), LineString.Coordinates(i + 1), oTempLine.Length, oHalfLength - oSum)
                 ' The interpolated point can miss the line through rounding, so Contains may fail.
                 ' In that case the point is snapped to the nearest point on the line.
                 If LineString.Contains(Me.Factory.CreatePoint(New NetTopologySuite.Geometries.Coordinate(oTempPunkt.X, oTempPunkt.Y))) Then
@@ -62,9 +62,9 @@ Partial Public Class clsFunctions
         End If
 
         For i = 0 To MultiLineString.Count - 1
-            Dim oLine = Me.GetCenterFromLineString(MultiLineString.GetGeometryN(i))
-            oXsummary += oLine.X
-            oYsummary += oLine.Y
+            Dim oLineCenter = Me.GetCenterFromLineString(MultiLineString.GetGeometryN(i))
+            oXsummary += oLineCenter.X
+            oYsummary += oLineCenter.Y
             oCount += 1
         Next
 
@@ -118,12 +118,10 @@ Partial Public Class clsFunctions
             End If
         ElseIf TypeOf (Geometry) Is NetTopologySuite.Geometries.LineString Then
             Dim oLine As NetTopologySuite.Geometries.LineString = Geometry
-            Dim oCenterPointLine = Me.GetCenterFromLineString(oLine)
-            Return oCenterPointLine
+            Return Me.GetCenterFromLineString(oLine)
         ElseIf TypeOf (Geometry) Is NetTopologySuite.Geometries.MultiLineString Then
             Dim oLine As NetTopologySuite.Geometries.MultiLineString = Geometry
-            Dim oCenterPointLine = Me.GetCenterFromMultiLineString(oLine)
-            Return oCenterPointLine
+            Return Me.GetCenterFromMultiLineString(oLine)
         ElseIf TypeOf (Geometry) Is NetTopologySuite.Geometries.MultiPoint Then
             Dim oMultiPoint As NetTopologySuite.Geometries.MultiPoint = Geometry
             If oMultiPoint.Geometries.Length = 0 Then
@@ -656,8 +654,8 @@ Partial Public Class clsFunctions
                     Length = 0
                     Dim TempArea As Double = 0
                     Dim TempLength As Double = 0
-                    For histindex = 0 To oGeometry.NumGeometries - 1
-                        GetAreaAndLength(oGeometry.GetGeometryN(histindex), EPSG, TempArea, TempLength)
+                    For iPart = 0 To oGeometry.NumGeometries - 1
+                        GetAreaAndLength(oGeometry.GetGeometryN(iPart), EPSG, TempArea, TempLength)
                         Length += TempLength
                         Area += TempArea
                     Next
@@ -765,17 +763,17 @@ Partial Public Class clsFunctions
     Public Shared Function GetQueryFeatureSet(FeatureSet As Vektorsatz, Query As String) As Vektorsatz
         ' The result gets the same geometry type and column schema. A query matching nothing
         ' returns this empty set.
-        Dim returnliste As New Vektorsatz(FeatureSet.Geometrieart)
+        Dim oResultSet As New Vektorsatz(FeatureSet.Geometrieart)
 
         'Schema
         For i = 0 To FeatureSet.Sachdaten.Columns.Count - 1
-            returnliste.Sachdaten.Columns.Add(FeatureSet.Sachdaten.Columns(i).ColumnName, FeatureSet.Sachdaten.Columns(i).DataType)
+            oResultSet.Sachdaten.Columns.Add(FeatureSet.Sachdaten.Columns(i).ColumnName, FeatureSet.Sachdaten.Columns(i).DataType)
         Next
 
         ' Query uses the DataTable.Select filter syntax.
         Dim Rows = FeatureSet.Sachdaten.Select(Query.Trim)
 
-        If Not Rows.Length > 0 Then Return returnliste
+        If Not Rows.Length > 0 Then Return oResultSet
 
         Dim Index As Integer
 
@@ -783,10 +781,10 @@ Partial Public Class clsFunctions
             ' Objekte is indexed by row position, so it must stay in the same order as the rows of
             ' Sachdaten.
             Index = FeatureSet.Sachdaten.Rows.IndexOf(Row)
-            returnliste.Hinzufuegen(FeatureSet.Objekte(Index).Geometrie, Row.ItemArray)
+            oResultSet.Hinzufuegen(FeatureSet.Objekte(Index).Geometrie, Row.ItemArray)
         Next
 
-        Return returnliste
+        Return oResultSet
     End Function
 
     ''' <summary>

@@ -158,7 +158,7 @@ Partial Public Class clsFunctions
 
         Dim mrNew As Double
 
-        Dim IsInvertX As Boolean = False
+        Dim IsInverted As Boolean = False
 
         ' A zero height would make the ratio infinite, so the extent is left unchanged.
         If MapHeight = 0 Then Exit Sub
@@ -166,28 +166,27 @@ Partial Public Class clsFunctions
 
         X = Extent.MinX
         Y = Extent.MinY
-        Dim dx As Double = Extent.MaxX
-        Dim dy As Double = Extent.MaxY
+        Dim dMaxX As Double = Extent.MaxX
+        Dim dMaxY As Double = Extent.MaxY
 
         ' Reversed bounds are put in order first. The flag is set for either axis, and Extent is
         ' replaced only when something was swapped.
-        If dx < X Then
+        If dMaxX < X Then
             Dim t As Double = X
-            X = dx
-            dx = t
-            IsInvertX = True
+            X = dMaxX
+            dMaxX = t
+            IsInverted = True
         End If
-        If dy < Y Then
+        If dMaxY < Y Then
             Dim t As Double = Y
-            Y = dy
-            dy = t
-            IsInvertX = True
+            Y = dMaxY
+            dMaxY = t
+            IsInverted = True
         End If
-        If IsInvertX = True Then Extent = New Ausdehnung(X, Y, dx, dy)
+        If IsInverted = True Then Extent = New Ausdehnung(X, Y, dMaxX, dMaxY)
 
-        ' The names swap here: Y holds the centre of the X range and X the centre of the Y range.
-        Y = (Extent.MaxX + Extent.MinX) / 2
-        X = (Extent.MaxY + Extent.MinY) / 2
+        X = (Extent.MaxX + Extent.MinX) / 2
+        Y = (Extent.MaxY + Extent.MinY) / 2
 
         ' After the reordering above, MaxX >= MinX, so every branch works out to MaxX - MinX. b is
         ' the height this width needs at the window's ratio.
@@ -199,7 +198,7 @@ Partial Public Class clsFunctions
             b = (Math.Abs(Extent.MinX) - Math.Abs(Extent.MaxX)) / mrNew
         End If
 
-        oAus1 = New Ausdehnung(Extent.MinX, X - (b / 2), Extent.MaxX, X + (b / 2))
+        oAus1 = New Ausdehnung(Extent.MinX, Y - (b / 2), Extent.MaxX, Y + (b / 2))
 
         If Extent.MaxY >= 0 AndAlso Extent.MinY >= 0 Then
             b = (Extent.MaxY - Extent.MinY) * mrNew
@@ -209,7 +208,7 @@ Partial Public Class clsFunctions
             b = (Math.Abs(Extent.MinY) - Math.Abs(Extent.MaxY)) * mrNew
         End If
 
-        oAus2 = New Ausdehnung(Y - (b / 2), Extent.MinY, Y + (b / 2), Extent.MaxY)
+        oAus2 = New Ausdehnung(X - (b / 2), Extent.MinY, X + (b / 2), Extent.MaxY)
 
         ' Example: extent 0..100 × 0..100 in a 200×100 window (ratio 2). oAus1 is 0..100 × 25..75
         ' and oAus2 is -50..150 × 0..100. A box covering both is 200×100, matching the window.
@@ -221,10 +220,10 @@ Partial Public Class clsFunctions
     Public Shared Function IsClockwise(oPoly As Polygon) As Boolean
         Dim XMinWert As Double
         Dim iXMin As Integer
-        Dim iNMin As Integer
-        Dim iNMax As Integer
-        Dim VorNach As Double
-        Dim VorVorNach As Double
+        Dim iVor As Integer
+        Dim iNach As Integer
+        Dim SteigungNach As Double
+        Dim SteigungVor As Double
         Dim dR As Double
 
         For i As Integer = 0 To oPoly.NumPoints - 1
@@ -237,39 +236,39 @@ Partial Public Class clsFunctions
         ' The ring is assumed closed. If the leftmost vertex is the closing point, index 1 follows
         ' it, because index 0 is the same point.
         If iXMin = oPoly.NumPoints - 1 Then
-            iNMax = 1
+            iNach = 1
         Else
-            iNMax = iXMin + 1
+            iNach = iXMin + 1
         End If
 
         ' Likewise, at index 0 the preceding vertex is NumPoints - 2, skipping the closing
         ' duplicate.
         If iXMin = 0 Then
-            iNMin = oPoly.NumPoints - 2
+            iVor = oPoly.NumPoints - 2
         Else
-            iNMin = iXMin - 1
+            iVor = iXMin - 1
         End If
 
         ' A vertical edge would divide by zero. 0.0001 stands in for dx, giving a very steep slope
         ' whose sign follows dy.
-        If oPoly.Coordinates(iNMax).X = oPoly.Coordinates(iXMin).X Then
-            dR = (oPoly.Coordinates(iNMax).X - oPoly.Coordinates(iXMin).X + 0.0001)
+        If oPoly.Coordinates(iNach).X = oPoly.Coordinates(iXMin).X Then
+            dR = (oPoly.Coordinates(iNach).X - oPoly.Coordinates(iXMin).X + 0.0001)
         Else
-            dR = (oPoly.Coordinates(iNMax).X - oPoly.Coordinates(iXMin).X)
+            dR = (oPoly.Coordinates(iNach).X - oPoly.Coordinates(iXMin).X)
         End If
-        VorNach = ((oPoly.Coordinates(iNMax).Y - oPoly.Coordinates(iXMin).Y) / dR)
+        SteigungNach = ((oPoly.Coordinates(iNach).Y - oPoly.Coordinates(iXMin).Y) / dR)
 
-        If oPoly.Coordinates(iNMin).X = oPoly.Coordinates(iXMin).X Then
-            dR = (oPoly.Coordinates(iNMin).X - oPoly.Coordinates(iXMin).X + 0.0001)
+        If oPoly.Coordinates(iVor).X = oPoly.Coordinates(iXMin).X Then
+            dR = (oPoly.Coordinates(iVor).X - oPoly.Coordinates(iXMin).X + 0.0001)
         Else
-            dR = (oPoly.Coordinates(iNMin).X - oPoly.Coordinates(iXMin).X)
+            dR = (oPoly.Coordinates(iVor).X - oPoly.Coordinates(iXMin).X)
         End If
-        VorVorNach = ((oPoly.Coordinates(iNMin).Y - oPoly.Coordinates(iXMin).Y) / dR)
+        SteigungVor = ((oPoly.Coordinates(iVor).Y - oPoly.Coordinates(iXMin).Y) / dR)
 
         ' At the leftmost vertex both neighbours lie to the right, so a steeper following edge
         ' means a clockwise ring with Y pointing up. Example: (1,1),(1,2),(2,2),(2,1),(1,1) gives
         ' slopes 10000 and 0, so True. Equal slopes give False.
-        If VorNach > VorVorNach Then
+        If SteigungNach > SteigungVor Then
             Return True
         Else
             Return False
@@ -296,7 +295,7 @@ Partial Public Class clsFunctions
         Dim Minute As Integer
         Dim Sekunde As Integer
         Dim MilliSekunde As Decimal
-        Dim sMilliSekunde As String
+        Dim sDezimalWert As String
 
         If Dezimalgrad2Grad(Dezimalgrad, Grad, Minute, Sekunde, MilliSekunde) = False Then Return ""
 
@@ -305,13 +304,13 @@ Partial Public Class clsFunctions
                 ' MilliSekunde is sixtieths of a second, so /3600 turns it into minutes. Example:
                 ' 48.1375° gives lw 8.25.
                 Dim lw As Double = clsGlobalFunctions.CDbl_DE(Minute + Sekunde / 60 + CDbl(MilliSekunde / 3600))
-                sMilliSekunde = lw.ToString("00.00000")
+                sDezimalWert = lw.ToString("00.00000")
                 If IsBreite Then         'Breite -90° bis 90°
-                    If Dezimalgrad < 0 Then Return (Grad * -1).ToString & "° " & sMilliSekunde & "' S"
-                    Return (Grad).ToString & "° " & sMilliSekunde & "' N"
+                    If Dezimalgrad < 0 Then Return (Grad * -1).ToString & "° " & sDezimalWert & "' S"
+                    Return (Grad).ToString & "° " & sDezimalWert & "' N"
                 Else                            'Länge -180° bis +180°
-                    If Dezimalgrad < 0 Then Return (Grad * -1).ToString & "° " & sMilliSekunde & "' W"
-                    Return (Grad).ToString & "° " & sMilliSekunde & "' E"
+                    If Dezimalgrad < 0 Then Return (Grad * -1).ToString & "° " & sDezimalWert & "' W"
+                    Return (Grad).ToString & "° " & sDezimalWert & "' E"
                 End If
 
             Case eNotationGeographischeKoordinaten.Grad_Minute_DezimalSekunde
@@ -333,14 +332,14 @@ Partial Public Class clsFunctions
                 ' Whole seconds plus sixtieths as a fraction. Example: Sekunde 15, MilliSekunde 30
                 ' gives 15.5.
                 Dim lw As Double = clsGlobalFunctions.CDbl_DE(Sekunde + (MilliSekunde / 60))
-                sMilliSekunde = lw.ToString("00.00000")
+                sDezimalWert = lw.ToString("00.00000")
 
                 If IsBreite Then
-                    If Dezimalgrad < 0 Then Return (Grad * -1).ToString & "° " & Minute.ToString("D2") & "' " & sMilliSekunde & "'' S"
-                    Return (Grad).ToString & "° " & Minute.ToString("D2") & "' " & sMilliSekunde & "'' N"
+                    If Dezimalgrad < 0 Then Return (Grad * -1).ToString & "° " & Minute.ToString("D2") & "' " & sDezimalWert & "'' S"
+                    Return (Grad).ToString & "° " & Minute.ToString("D2") & "' " & sDezimalWert & "'' N"
                 Else
-                    If Dezimalgrad < 0 Then Return (Grad * -1).ToString & "° " & Minute.ToString("D2") & "' " & sMilliSekunde & "'' W"
-                    Return (Grad).ToString & "° " & Minute.ToString("D2") & "' " & sMilliSekunde & "'' E"
+                    If Dezimalgrad < 0 Then Return (Grad * -1).ToString & "° " & Minute.ToString("D2") & "' " & sDezimalWert & "'' W"
+                    Return (Grad).ToString & "° " & Minute.ToString("D2") & "' " & sDezimalWert & "'' E"
                 End If
 
             Case eNotationGeographischeKoordinaten.Grad_Minute_Sekunde

@@ -180,23 +180,23 @@ Partial Public Class clsFunctions
         Y = -9999
 
         If GradString.Contains("S") Then
-            Dim iPosS As Integer = GradString.IndexOf("S")
+            Dim iPosBuchstabe As Integer = GradString.IndexOf("S")
             ' A hemisphere is parsed only if the letter comes before its numbers and a seconds
             ' mark "''" (two apostrophes) follows them, as in "N52°30'15''". Text such as
             ' "52°30'15''N" leaves the value at -9999.
-            Dim iPosApost As Integer = GradString.IndexOf("''", iPosS)
+            Dim iPosApost As Integer = GradString.IndexOf("''", iPosBuchstabe)
             If iPosApost > -1 Then
-                Dim S As String = GradString.Substring(iPosS, iPosApost - iPosS)
-                S = S.Replace("S", "")
-                S = S.Replace("°", "-")
-                S = S.Replace("'", "-")
-                S = S.Replace(" ", "")
+                Dim sTeil As String = GradString.Substring(iPosBuchstabe, iPosApost - iPosBuchstabe)
+                sTeil = sTeil.Replace("S", "")
+                sTeil = sTeil.Replace("°", "-")
+                sTeil = sTeil.Replace("'", "-")
+                sTeil = sTeil.Replace(" ", "")
                 ' Degrees and minutes marks both become "-", so "S52°30'15''" is split into
                 ' "52", "30" and "15". Exactly three or more numeric parts are needed.
-                Dim SArray As String() = S.Split("-"c)
-                If SArray.Length > 2 Then
-                    If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        Y = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
+                Dim aTeile As String() = sTeil.Split("-"c)
+                If aTeile.Length > 2 Then
+                    If IsNumber(aTeile(0)) And IsNumber(aTeile(1)) And IsNumber(aTeile(2)) Then
+                        Y = Grad2Dezimalgrad(CInt(aTeile(0)), CInt(aTeile(1)), CInt(aTeile(2)), 0)
                         ' A southern value over 90 becomes 9999 and is then negated to -9999.
                         ' The final check therefore treats it as not found and returns False.
                         If Y > 90.0F Then
@@ -211,18 +211,18 @@ Partial Public Class clsFunctions
         ' The blocks run in the order S, N, W, O, E. If several letters are present, a later
         ' block overwrites the value set by an earlier one.
         If GradString.Contains("N") Then
-            Dim iPosS As Integer = GradString.IndexOf("N")
-            Dim iPosApost As Integer = GradString.IndexOf("''", iPosS)
+            Dim iPosBuchstabe As Integer = GradString.IndexOf("N")
+            Dim iPosApost As Integer = GradString.IndexOf("''", iPosBuchstabe)
             If iPosApost > -1 Then
-                Dim S As String = GradString.Substring(iPosS, iPosApost - iPosS)
-                S = S.Replace("N", "")
-                S = S.Replace("°", "-")
-                S = S.Replace("'", "-")
-                S = S.Replace(" ", "")
-                Dim SArray As String() = S.Split("-"c)
-                If SArray.Length > 2 Then
-                    If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        Y = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
+                Dim sTeil As String = GradString.Substring(iPosBuchstabe, iPosApost - iPosBuchstabe)
+                sTeil = sTeil.Replace("N", "")
+                sTeil = sTeil.Replace("°", "-")
+                sTeil = sTeil.Replace("'", "-")
+                sTeil = sTeil.Replace(" ", "")
+                Dim aTeile As String() = sTeil.Split("-"c)
+                If aTeile.Length > 2 Then
+                    If IsNumber(aTeile(0)) And IsNumber(aTeile(1)) And IsNumber(aTeile(2)) Then
+                        Y = Grad2Dezimalgrad(CInt(aTeile(0)), CInt(aTeile(1)), CInt(aTeile(2)), 0)
                         ' A northern value over 90 is turned into the not-found marker, so the
                         ' final check rejects it.
                         If Y > 90.0F Then
@@ -234,18 +234,18 @@ Partial Public Class clsFunctions
         End If
 
         If GradString.Contains("W") Then
-            Dim iPosS As Integer = GradString.IndexOf("W")
-            Dim iPosApost As Integer = GradString.IndexOf("''", iPosS)
+            Dim iPosBuchstabe As Integer = GradString.IndexOf("W")
+            Dim iPosApost As Integer = GradString.IndexOf("''", iPosBuchstabe)
             If iPosApost > -1 Then
-                Dim S As String = GradString.Substring(iPosS, iPosApost - iPosS)
-                S = S.Replace("W", "")
-                S = S.Replace("°", "-")
-                S = S.Replace("'", "-")
-                S = S.Replace(" ", "")
-                Dim SArray As String() = S.Split("-"c)
-                If SArray.Length > 2 Then
-                    If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        X = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
+                Dim sTeil As String = GradString.Substring(iPosBuchstabe, iPosApost - iPosBuchstabe)
+                sTeil = sTeil.Replace("W", "")
+                sTeil = sTeil.Replace("°", "-")
+                sTeil = sTeil.Replace("'", "-")
+                sTeil = sTeil.Replace(" ", "")
+                Dim aTeile As String() = sTeil.Split("-"c)
+                If aTeile.Length > 2 Then
+                    If IsNumber(aTeile(0)) And IsNumber(aTeile(1)) And IsNumber(aTeile(2)) Then
+                        X = Grad2Dezimalgrad(CInt(aTeile(0)), CInt(aTeile(1)), CInt(aTeile(2)), 0)
                         If X > 180.0F Then
                             X = 9999
                         End If
@@ -257,18 +257,18 @@ Partial Public Class clsFunctions
 
         ' "O" is handled exactly like "E", giving a positive longitude.
         If GradString.Contains("O") Then
-            Dim iPosS As Integer = GradString.IndexOf("O")
-            Dim iPosApost As Integer = GradString.IndexOf("''", iPosS)
+            Dim iPosBuchstabe As Integer = GradString.IndexOf("O")
+            Dim iPosApost As Integer = GradString.IndexOf("''", iPosBuchstabe)
             If iPosApost > -1 Then
-                Dim S As String = GradString.Substring(iPosS, iPosApost - iPosS)
-                S = S.Replace("O", "")
-                S = S.Replace("°", "-")
-                S = S.Replace("'", "-")
-                S = S.Replace(" ", "")
-                Dim SArray As String() = S.Split("-"c)
-                If SArray.Length > 2 Then
-                    If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        X = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
+                Dim sTeil As String = GradString.Substring(iPosBuchstabe, iPosApost - iPosBuchstabe)
+                sTeil = sTeil.Replace("O", "")
+                sTeil = sTeil.Replace("°", "-")
+                sTeil = sTeil.Replace("'", "-")
+                sTeil = sTeil.Replace(" ", "")
+                Dim aTeile As String() = sTeil.Split("-"c)
+                If aTeile.Length > 2 Then
+                    If IsNumber(aTeile(0)) And IsNumber(aTeile(1)) And IsNumber(aTeile(2)) Then
+                        X = Grad2Dezimalgrad(CInt(aTeile(0)), CInt(aTeile(1)), CInt(aTeile(2)), 0)
                         If X > 180.0F Then
                             X = -9999
                         End If
@@ -278,18 +278,18 @@ Partial Public Class clsFunctions
         End If
 
         If GradString.Contains("E") Then
-            Dim iPosS As Integer = GradString.IndexOf("E")
-            Dim iPosApost As Integer = GradString.IndexOf("''", iPosS)
+            Dim iPosBuchstabe As Integer = GradString.IndexOf("E")
+            Dim iPosApost As Integer = GradString.IndexOf("''", iPosBuchstabe)
             If iPosApost > -1 Then
-                Dim S As String = GradString.Substring(iPosS, iPosApost - iPosS)
-                S = S.Replace("E", "")
-                S = S.Replace("°", "-")
-                S = S.Replace("'", "-")
-                S = S.Replace(" ", "")
-                Dim SArray As String() = S.Split("-"c)
-                If SArray.Length > 2 Then
-                    If IsNumber(SArray(0)) And IsNumber(SArray(1)) And IsNumber(SArray(2)) Then
-                        X = Grad2Dezimalgrad(CInt(SArray(0)), CInt(SArray(1)), CInt(SArray(2)), 0)
+                Dim sTeil As String = GradString.Substring(iPosBuchstabe, iPosApost - iPosBuchstabe)
+                sTeil = sTeil.Replace("E", "")
+                sTeil = sTeil.Replace("°", "-")
+                sTeil = sTeil.Replace("'", "-")
+                sTeil = sTeil.Replace(" ", "")
+                Dim aTeile As String() = sTeil.Split("-"c)
+                If aTeile.Length > 2 Then
+                    If IsNumber(aTeile(0)) And IsNumber(aTeile(1)) And IsNumber(aTeile(2)) Then
+                        X = Grad2Dezimalgrad(CInt(aTeile(0)), CInt(aTeile(1)), CInt(aTeile(2)), 0)
                         If X > 180.0F Then
                             X = -9999
                         End If
@@ -371,7 +371,7 @@ Partial Public Class clsFunctions
     End Function
 
     ''' <summary>
-    ''' Rechnet ein Geometry-Objekt in einen String zur Kompatibilität mit MapWindows4 um.
+    ''' Rechnet ein Geometry-Objekt in einen String zur Kompatibilität mit MapWindow4 um.
     ''' </summary>
     ''' <param name="Geometry">Geometry, die umgerechnet werden soll.</param>
     Public Shared Function Geometry2MapWindow4String(Geometry As Geometry) As String
@@ -391,7 +391,7 @@ Partial Public Class clsFunctions
         ElseIf TypeOf Geometry Is MultiPolygon Then
             oMultiPolygon = DirectCast(Geometry, MultiPolygon)
         ElseIf TypeOf Geometry Is Geometry Then
-            oGeometry = DirectCast(Geometry, Geometry)
+            oGeometry = Geometry
         End If
 
 
@@ -452,11 +452,11 @@ Partial Public Class clsFunctions
             Dim s As String = "5;"
             Dim iIndex As Integer = 0
             For i As Integer = 0 To oMultiPolygon.NumGeometries - 1
-                Dim oLine As Polygon = DirectCast(oMultiPolygon.Geometries(i), Polygon)
+                Dim oPolygonTeil As Polygon = DirectCast(oMultiPolygon.Geometries(i), Polygon)
                 s = s & iIndex & ";"
                 oStartP = Nothing
                 oEndP = Nothing
-                For Each oPoint In oLine.Coordinates
+                For Each oPoint In oPolygonTeil.Coordinates
                     iIndex = iIndex + 1
                     If oStartP Is Nothing Then oStartP = oPoint
                     oEndP = oPoint
@@ -476,20 +476,20 @@ Partial Public Class clsFunctions
     End Function
 
     ''' <summary>
-    ''' Rechnet ein MapWindows4-Geometry-Array in ein Geometry-Objekt um.
+    ''' Rechnet ein MapWindow4-Geometry-Array in ein Geometry-Objekt um.
     ''' </summary>
     ''' <param name="Geometry">String, der die umzuwandelnde Koordinate enthält.</param>
     Public Shared Function MapWindow4String2Geometry(Geometry As String) As Geometry
 
         Dim input As String()
-        Dim colPartEndPoints As New Collection
-        Dim text As String = ""
+        Dim colPartStartPoints As New Collection
+        Dim sCoordinates As String = ""
         Dim i As Integer
-        Dim j As Integer = 0
+        Dim iPartCount As Integer = 0
         Dim geomType As Integer
         Dim oPoint As Coordinate = Nothing
         Dim oPoints As List(Of Coordinate)
-        Dim lineString As LineString = Nothing
+        Dim oLineString As LineString = Nothing
         Dim poly As Polygon = Nothing
         Dim geom As Geometry = Nothing
         Dim lineStrings() As LineString = Nothing
@@ -514,41 +514,41 @@ Partial Public Class clsFunctions
                     ' taken as the coordinate text, and the last one wins.
                     For i = 1 To input.Length - 1
                         If IsNumber(input(i)) Then
-                            colPartEndPoints.Add(CInt(input(i)))
-                            j = j + 1
+                            colPartStartPoints.Add(CInt(input(i)))
+                            iPartCount = iPartCount + 1
                         Else
-                            text = input(i)
+                            sCoordinates = input(i)
                         End If
                     Next
-                    If j = 0 Then
+                    If iPartCount = 0 Then
                         Return Nothing
                     Else
                         Select Case geomType
                             Case 3
-                                Array.Resize(lineStrings, j)
+                                Array.Resize(lineStrings, iPartCount)
                             Case 5
-                                Array.Resize(polys, j)
+                                Array.Resize(polys, iPartCount)
                         End Select
 
                         ' Trimming the trailing "|" avoids an empty last element, which would
                         ' otherwise be read as a coordinate.
-                        text = text.Trim("|"c)
-                        text = text.Replace(".", ",")
-                        input = text.Split("|"c)
+                        sCoordinates = sCoordinates.Trim("|"c)
+                        sCoordinates = sCoordinates.Replace(".", ",")
+                        input = sCoordinates.Split("|"c)
 
-                        ' Collection is 1-based, so part i is read from colPartEndPoints(i).
-                        For i = 1 To colPartEndPoints.Count
+                        ' Collection is 1-based, so part i is read from colPartStartPoints(i).
+                        For i = 1 To colPartStartPoints.Count
                             oPoints = New List(Of Coordinate)
                             ' Each vertex occupies two entries (x and y), so a vertex offset
                             ' is doubled to give an array index.
-                            Dim startPointIndex As Integer = CInt(colPartEndPoints(i)) * 2
+                            Dim startPointIndex As Integer = CInt(colPartStartPoints(i)) * 2
                             Dim endPointIndex As Integer
 
-                            If i <> colPartEndPoints.Count Then
+                            If i <> colPartStartPoints.Count Then
                                 ' The part ends at the vertex just before the next part's
                                 ' start. For example, "3;0;3;" with 5 vertices gives indices
                                 ' 0..4 and 6..8.
-                                endPointIndex = (CInt(colPartEndPoints(i + 1)) * 2) - 2
+                                endPointIndex = (CInt(colPartStartPoints(i + 1)) * 2) - 2
                             Else
                                 endPointIndex = input.Length - 2
                             End If
@@ -563,8 +563,8 @@ Partial Public Class clsFunctions
                                     ' read.
                                     geom = oGeometryFactory.Factory.CreatePoint(oPoint)
                                 Case 3
-                                    lineString = oGeometryFactory.Factory.CreateLineString(oPoints.ToArray)
-                                    lineStrings(i - 1) = lineString
+                                    oLineString = oGeometryFactory.Factory.CreateLineString(oPoints.ToArray)
+                                    lineStrings(i - 1) = oLineString
                                 Case 5
                                     poly = oGeometryFactory.Factory.CreatePolygon(oPoints.ToArray)
                                     polys(i - 1) = poly
@@ -572,12 +572,12 @@ Partial Public Class clsFunctions
                         Next
                         ' A point with several offsets, or any type other than 1, 3 or 5,
                         ' falls through to Nothing.
-                        If j = 1 Then
+                        If iPartCount = 1 Then
                             Select Case geomType
                                 Case 1
                                     Return geom
                                 Case 3
-                                    Return lineString
+                                    Return oLineString
                                 Case 5
                                     Return poly
                                 Case Else
@@ -605,7 +605,7 @@ Partial Public Class clsFunctions
     ''' <param name="oPoint">Point, zu dem der Index ermittelt werden soll.</param>
     Public Shared Function GetClosestPointIndex(oGeo As Geometry, oPoint As Point) As Integer
 
-        Dim AktDist As Double = 0
+        Dim MinDist As Double = 0
         Dim ActDistGeom As Double
         Dim oFoundIndex As Integer = -1
         Dim oGeometryFactory As clsGeometryFactory = New clsGeometryFactory
@@ -619,8 +619,8 @@ Partial Public Class clsFunctions
             Dim oGeom As Geometry = oGeometryFactory.Factory.CreatePoint(New Coordinate(oGeo.Coordinates(i).X, oGeo.Coordinates(i).Y))
             ActDistGeom = oGeom.Distance(oPoint)
             ' The strict "<" keeps the earlier vertex when two are equally close.
-            If ((oFoundIndex = -1) Or (ActDistGeom < AktDist)) Then
-                AktDist = ActDistGeom
+            If ((oFoundIndex = -1) Or (ActDistGeom < MinDist)) Then
+                MinDist = ActDistGeom
                 oFoundIndex = i
             End If
         Next
