@@ -499,7 +499,7 @@ Public Class clsCoordinateSystems
     ''' </summary>
     Public Function GetUTMZone(X As Double) As Integer
         Dim lngZone As Integer
-        Dim bolWex As Boolean
+        Dim bolWest As Boolean
 
         ' keine UTM-Zone
         If X < -180 Then Return 0
@@ -509,12 +509,12 @@ Public Class clsCoordinateSystems
         If X = 180 Then Return 0
 
         If X < 0 Then
-            bolWex = True
+            bolWest = True
             X = Math.Abs(X)
         End If
         ' Math.Floor returns a Double, which the assignment converts to Integer.
         lngZone = Math.Floor(X / 6)
-        If bolWex Then
+        If bolWest Then
             lngZone = 30 - lngZone ' different to zones in eastern hemisphere!
         Else
             lngZone = 31 + lngZone
@@ -834,12 +834,12 @@ Public Class clsCoordinateSystems
 
         sorted = New SortedList(Of String, String)
         Proj4 = Proj4.Trim.ToLower
-        For Each i As String In Proj4.Split("+"c)
-            If i.Trim = "" Then Continue For
-            key = i.Trim
+        For Each sEintrag As String In Proj4.Split("+"c)
+            If sEintrag.Trim = "" Then Continue For
+            key = sEintrag.Trim
             value = ""
-            If i.Contains("=") Then
-                parts = i.Trim.Split("="c)
+            If sEintrag.Contains("=") Then
+                parts = sEintrag.Trim.Split("="c)
                 If parts.Length > 1 Then
                     key = parts(0).Trim
                     value = parts(1).Trim
@@ -1168,7 +1168,7 @@ Public Class clsCoordinateSystems
         ' 2. Zweite Überprüfung: die Parameter des Systems werden mit den Parametern der hier verwendeten Daten verglichen.
         Dim sAbbildung = AbbildungNormiert(TextAus(ESRIString, "PROJECTION"))
         Dim dMittelmeridian = ZahlAus(ESRIString, "Central_Meridian")
-        Dim dWest = ZahlAus(ESRIString, "False_Easting")
+        Dim dOstversatz = ZahlAus(ESRIString, "False_Easting")
         ' Missing names read as "" and missing numbers as 0. A text with neither a projection nor
         ' an ellipsoid name is rejected before any candidate is tried, since it would otherwise be
         ' compared on absent values alone.
@@ -1194,7 +1194,7 @@ Public Class clsCoordinateSystems
                 dCentral_Meridian = ZahlAus(TestString, "Central_Meridian")
                 dFalse_Easting = ZahlAus(TestString, "False_Easting")
                 If Not Math.Abs(dCentral_Meridian - dMittelmeridian) > 0.000001 Then
-                    If Not Math.Abs(dFalse_Easting - dWest) > 0.001 Then
+                    If Not Math.Abs(dFalse_Easting - dOstversatz) > 0.001 Then
                         Return AufGefuehrtesSystem(kandidat.Key)
                     End If
                 End If
@@ -1216,7 +1216,7 @@ Public Class clsCoordinateSystems
         ' A number too large for Integer fails TryParse and gives 0.
         Dim nStelle As Integer
         Dim sText As String
-        Dim sZiffern As String
+        Dim sNachEPSG As String
         Dim nErgebnis As Integer
 
         ' Der Bezug steht als eigener Abschnitt: AUTHORITY["EPSG","25832"]
@@ -1231,22 +1231,22 @@ Public Class clsCoordinateSystems
         If sText.IndexOf("EPSG", StringComparison.OrdinalIgnoreCase) < 0 Then Return 0
 
         ' Ziffernfolge nach dem Namen des Bezugs
-        Dim sbTemp As New Text.StringBuilder
+        Dim sbZiffern As New Text.StringBuilder
         Dim bGefunden As Boolean = False
         ' Characters before the first digit, such as the quote and comma, are skipped. The first
         ' non-digit after a digit ends the number.
-        sZiffern = sText.Substring(sText.IndexOf("EPSG", StringComparison.OrdinalIgnoreCase) + 4)
-        For Each eChar As Char In sZiffern
+        sNachEPSG = sText.Substring(sText.IndexOf("EPSG", StringComparison.OrdinalIgnoreCase) + 4)
+        For Each eChar As Char In sNachEPSG
             If Char.IsDigit(eChar) Then
-                sbTemp.Append(eChar)
+                sbZiffern.Append(eChar)
                 bGefunden = True
             ElseIf bGefunden Then
                 Exit For
             End If
         Next
 
-        If sbTemp.Length = 0 Then Return 0
-        If Integer.TryParse(sbTemp.ToString, nErgebnis) = False Then Return 0
+        If sbZiffern.Length = 0 Then Return 0
+        If Integer.TryParse(sbZiffern.ToString, nErgebnis) = False Then Return 0
 
         Return nErgebnis
 

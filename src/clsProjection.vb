@@ -45,7 +45,7 @@ Public Class clsProjection
 		' Prüfen auf unzulässige Werte.
 		If x < -20037508.34278924 OrElse x > 20037508.34278924 Then Return False
 
-		' Rechenregeln von EPSG:4326 in 3856 und zurück
+		' Rechenregeln von EPSG:4326 in 3857 und zurück
 		Dim lonGrad = x / 6378137 * (180 / Math.PI)
 		' With x inside the range, lonGrad lies in -180..180 and Faktor is 0. The exception is
 		' exactly x = 20037508.34278924, where lonGrad = 180, Faktor = 1 and the result is
@@ -223,16 +223,16 @@ Public Class clsProjection
 		Dim BasisEPSG As Integer = 4326
 		Dim ZielEPSG As Integer = 3035
 
-		Dim puffer = X
-		Dim puffer2 = Y
+		Dim pufferX = X
+		Dim pufferY = Y
 
 		' Calls the unrounded path, so the LAEA result keeps its decimals whatever HasDecimals
 		' says for 3035.
-		If Not ProjectPointUngerundet(puffer, puffer2, BasisEPSG, ZielEPSG) Then
+		If Not ProjectPointUngerundet(pufferX, pufferY, BasisEPSG, ZielEPSG) Then
 			Return False
 		Else
-			X = puffer
-			Y = puffer2
+			X = pufferX
+			Y = pufferY
 
 			Return True
 		End If
@@ -273,16 +273,16 @@ Public Class clsProjection
 			Return False
 		End If
 
-		Dim puffer = X
-		Dim puffer2 = Y
+		Dim pufferX = X
+		Dim pufferY = Y
 
-		If Not ProjectPoint(puffer, puffer2, BasisEPSG, ZielEPSG) Then
+		If Not ProjectPoint(pufferX, pufferY, BasisEPSG, ZielEPSG) Then
 			Return False
 		Else
 			' The result is rounded to whole metres regardless of HasDecimals for the target
 			' zone.
-			X = Math.Round(puffer, 0)
-			Y = Math.Round(puffer2, 0)
+			X = Math.Round(pufferX, 0)
+			Y = Math.Round(pufferY, 0)
 
 			Return True
 		End If
@@ -290,7 +290,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Koordinatentransformation für einen einzelnen Punkt, gesteuert über die in der Säuledatenbank eingetragene Koordinatensysteme.
+	''' Koordinatentransformation für einen einzelnen Punkt, gesteuert über die in der EPSG-Datenbank eingetragenen Koordinatensysteme.
 	''' </summary>
 	''' <param name="Coordinate"></param>
 	''' <param name="EPSGSource">Das Ausgangsbezugssystem</param>
@@ -308,7 +308,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Koordinatentransformation für einen einzelnen Punkt, gesteuert über die in der Säuledatenbank eingetragene Koordinatensysteme.
+	''' Koordinatentransformation für einen einzelnen Punkt, gesteuert über die in der EPSG-Datenbank eingetragenen Koordinatensysteme.
 	''' </summary>
 	''' <param name="Coordinate"></param>
 	''' <param name="Proj4Source">Das Ausgangsbezugssystem als Proj4-String</param>
@@ -337,7 +337,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Koordinatentransformation für einen einzelnen Punkt, gesteuert über die in der Säuledatenbank eingetragene Koordinatensysteme.
+	''' Koordinatentransformation für einen einzelnen Punkt, gesteuert über die in der EPSG-Datenbank eingetragenen Koordinatensysteme.
 	''' </summary>
 	''' <param name="Coordinate"></param>
 	''' <param name="EPSGSource">Das Ausgangsbezugssystem</param>
@@ -357,7 +357,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Rechnet einen Punkt gesteuert über die bekannten Säulbezugssysteme.
+	''' Rechnet einen Punkt gesteuert über die bekannten EPSG-Bezugssysteme.
 	''' </summary>
 	''' <returns></returns>
 	Public Function ProjectPoint(ByRef x As Double, ByRef y As Double, EPSGSource As clsCoordinateSystems.eKnownEPSGSystems, EPSGTarget As clsCoordinateSystems.eKnownEPSGSystems) As Boolean
@@ -371,7 +371,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Rechnet einen Punkt gesteuert über die bekannten Säulbezugssysteme.
+	''' Rechnet einen Punkt gesteuert über die bekannten EPSG-Bezugssysteme.
 	''' </summary>
 	''' <returns></returns>
 	Public Function ProjectPoint(ByRef x As Double, ByRef y As Double, EPSGSource As Integer, EPSGTarget As Integer) As Boolean
@@ -422,7 +422,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Koordinatentransformation für einen einzelnen Punkt, gesteuert über die in der Säuledatenbank eingetragene Koordinatensysteme.
+	''' Koordinatentransformation für einen einzelnen Punkt, gesteuert über die in der EPSG-Datenbank eingetragenen Koordinatensysteme.
 	''' </summary>
 	''' <param name="Proj4Source">Das Ausgangsbezugssystem</param>
 	''' <param name="Proj4Target">Eine Zielkodierung des Bezugssystems als Integer-Wert.</param>
@@ -451,11 +451,11 @@ Public Class clsProjection
 	''' <returns></returns>
 	Public Function ProjectPointProj4NachWGS84(ByRef x As Double, ByRef y As Double, Proj4Quelle As String) As Boolean
 		'Alle Projektionen verwalten sich selbst, nur wenige Bezugssysteme könnten eingefügt werden. 
-		Dim snder = Bezugssystem.AusProj4OderNichts(Proj4Quelle)
-		If snder Is Nothing Then Return False
+		Dim oQuelle = Bezugssystem.AusProj4OderNichts(Proj4Quelle)
+		If oQuelle Is Nothing Then Return False
 
 		Dim Latitude, Longitude As Double
-		snder.NachWgs84(x, y, Latitude, Longitude)
+		oQuelle.NachWgs84(x, y, Latitude, Longitude)
 
 		' NaN in either output marks a failed conversion. x and y are written only after this
 		' check, in the order longitude, latitude.
@@ -505,7 +505,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Rechnet einen Sammel von Punkten von einem Bezugssystem der bekannten Säulen ins andere. Die Punkte werden dabei gleich verändert.
+	''' Rechnet eine Menge von Punkten von einem der bekannten EPSG-Bezugssysteme ins andere. Die Punkte werden dabei gleich verändert.
 	''' </summary>
 	''' <param name="PointsX">Array mit X-Werten</param>
 	''' <param name="PointsY">Array mit Y-Werten</param>
@@ -531,14 +531,14 @@ Public Class clsProjection
 
 		For c As Integer = 0 To PointsX.Length - 1
 
-			Dim puffer = PointsX(c)
-			Dim puffer2 = PointsY(c)
+			Dim pufferX = PointsX(c)
+			Dim pufferY = PointsY(c)
 
 			' Unrounded, so the result keeps decimals even for targets without them.
-			If ProjectPointUngerundet(puffer, puffer2, EPSGSource, EPSGTarget) Then
+			If ProjectPointUngerundet(pufferX, pufferY, EPSGSource, EPSGTarget) Then
 
-				PointsX(c) = puffer
-				PointsY(c) = puffer2
+				PointsX(c) = pufferX
+				PointsY(c) = pufferY
 
 			Else
 
@@ -553,7 +553,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Rechnet einen Sammel von Punkten von einem Bezugssystem der bekannten Säulen ins andere. Die Punkte werden dabei gleich verändert.
+	''' Rechnet eine Menge von Punkten von einem der bekannten EPSG-Bezugssysteme ins andere. Die Punkte werden dabei gleich verändert.
 	''' </summary>
 	''' <param name="PointsX">Array mit X-Werten</param>
 	''' <param name="PointsY">Array mit Y-Werten</param>
@@ -579,7 +579,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Rechnet einen Sammel von Punkten von einem Bezugssystem der bekannten Säulen ins andere. Die Punkte werden dabei gleich verändert.
+	''' Rechnet eine Menge von Punkten von einem der bekannten EPSG-Bezugssysteme ins andere. Die Punkte werden dabei gleich verändert.
 	''' </summary>
 	''' <param name="oFeatures"></param>
 	''' <param name="EPSGSource">EPSG-Schlüssel des ursprünglichen Systems</param>
@@ -617,7 +617,7 @@ Public Class clsProjection
 	End Function
 
 	''' <summary>
-	''' Rechnet einen Sammel von Punkten von einem Bezugssystem der bekannten Säulen ins andere. Die Punkte werden dabei gleich verändert.
+	''' Rechnet eine Menge von Punkten von einem der bekannten EPSG-Bezugssysteme ins andere. Die Punkte werden dabei gleich verändert.
 	''' </summary>
 	''' <param name="oFeatures"></param>
 	''' <param name="Proj4Source">Proj4-String des Quellsystems - kann auch nur ein EPSG-Code sein.</param>

@@ -147,14 +147,11 @@ Public Class clsRasterFunctions
 
             aMinX = MinX + (X - 1) * StepX
             aMaxX = aMinX + StepX
-            aMaxY = MaxY - (Y - 8) * StepY
-            ' aMaxY ends up as the southern edge and aMinY as the northern one. The
-            ' constructor call below passes them in that order, so the extent still runs south
-            ' to north. For example, cell 901 covers 5.8333 to 6.0 east and 55.0 to 55.1
-            ' north.
-            aMinY = aMaxY + StepY
+            aMinY = MaxY - (Y - 8) * StepY
+            ' For example, cell 901 covers 5.8333 to 6.0 east and 55.0 to 55.1 north.
+            aMaxY = aMinY + StepY
 
-            Return New Ausdehnung(aMinX, aMaxY, aMaxX, aMinY)
+            Return New Ausdehnung(aMinX, aMinY, aMaxX, aMaxY)
 
         Catch ex As Exception
             Return Nothing
@@ -252,7 +249,7 @@ Public Class clsRasterFunctions
     Public Shared Function GetRasterValue(X As Double, Y As Double, RasterExtent As Ausdehnung, RasterLength As Integer) As Integer
 
         Dim SBValue As New System.Text.StringBuilder
-        Dim value As Integer
+        Dim Quadrant As Integer
         Dim Extent As Ausdehnung
 
         Try
@@ -268,11 +265,11 @@ Public Class clsRasterFunctions
             ' then returns 0.
             Do
 
-                value = GetChildRaster(Extent, X, Y)
+                Quadrant = GetChildRaster(Extent, X, Y)
 
-                If value = 0 Then Exit Do
+                If Quadrant = 0 Then Exit Do
 
-                SBValue.Append(value.ToString)
+                SBValue.Append(Quadrant.ToString)
 
             Loop While SBValue.Length < RasterLength
 

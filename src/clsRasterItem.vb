@@ -279,11 +279,11 @@ Public Class clsRasterItem
                 If Minutenfeld < 1 Or Minutenfeld > 15 Then Return Nothing
                 If Not GetChild(Quadrant, oX1, oY1, oX2, oY2, oX3, oY3, oX4, oY4) Then Return Nothing
 
-                ' vY steps one fifth along the edge from corner 4 to corner 3, and vX steps
-                ' one third along the edge from corner 4 to corner 1. Both start at corner 4,
-                ' so the field grid is a parallelogram spanned from corner 4.
-                Dim vY As New Vector With {.X = (oX3 - oX4) / 5, .Y = (oY3 - oY4) / 5}
-                Dim vX As New Vector With {.X = (oX1 - oX4) / 3, .Y = (oY1 - oY4) / 3}
+                ' vColumnStep steps one fifth along the edge from corner 4 to corner 3, and
+                ' vRowStep one third along the edge from corner 4 to corner 1. Both start at
+                ' corner 4, so the field grid is a parallelogram spanned from corner 4.
+                Dim vColumnStep As New Vector With {.X = (oX3 - oX4) / 5, .Y = (oY3 - oY4) / 5}
+                Dim vRowStep As New Vector With {.X = (oX1 - oX4) / 3, .Y = (oY1 - oY4) / 3}
                 Dim iX, iY As Integer
 
                 Select Case Minutenfeld
@@ -307,16 +307,16 @@ Public Class clsRasterItem
                 End Select
 
                 ' Corner 4 is set last because corners 1 to 3 are all offset from its original
-                ' value. Example: with corner 4 at (0,0), vY (2,0) and vX (0,2), field 8 (iX
-                ' 2, iY 1) gives (4,4),(6,4),(6,2),(4,2).
-                oX1 = oX4 + iX * vY.X + (iY + 1) * vX.X
-                oY1 = oY4 + iX * vY.Y + (iY + 1) * vX.Y
-                oX2 = oX4 + (iX + 1) * vY.X + (iY + 1) * vX.X
-                oY2 = oY4 + (iX + 1) * vY.Y + (iY + 1) * vX.Y
-                oX3 = oX4 + (iX + 1) * vY.X + iY * vX.X
-                oY3 = oY4 + (iX + 1) * vY.Y + iY * vX.Y
-                oX4 = oX4 + iX * vY.X + iY * vX.X
-                oY4 = oY4 + iX * vY.Y + iY * vX.Y
+                ' value. Example: with corner 4 at (0,0), vColumnStep (2,0) and vRowStep (0,2),
+                ' field 8 (iX 2, iY 1) gives (4,4),(6,4),(6,2),(4,2).
+                oX1 = oX4 + iX * vColumnStep.X + (iY + 1) * vRowStep.X
+                oY1 = oY4 + iX * vColumnStep.Y + (iY + 1) * vRowStep.Y
+                oX2 = oX4 + (iX + 1) * vColumnStep.X + (iY + 1) * vRowStep.X
+                oY2 = oY4 + (iX + 1) * vColumnStep.Y + (iY + 1) * vRowStep.Y
+                oX3 = oX4 + (iX + 1) * vColumnStep.X + iY * vRowStep.X
+                oY3 = oY4 + (iX + 1) * vColumnStep.Y + iY * vRowStep.Y
+                oX4 = oX4 + iX * vColumnStep.X + iY * vRowStep.X
+                oY4 = oY4 + iX * vColumnStep.Y + iY * vRowStep.Y
 
                 ' Nord keeps the half on the corner 1/2 side by moving corners 4 and 3 to the
                 ' edge midpoints. Sued keeps the half on the corner 3/4 side. Central keeps
@@ -902,17 +902,17 @@ Public Class clsRasterItem
     End Function
 
     ''' <summary>
-    ''' Shrinks the ByRef corners to quadrant RasterWert. Any value outside 1 to 4, or an
+    ''' Shrinks the ByRef corners to the given quadrant. Any value outside 1 to 4, or an
     ''' exception, returns False and leaves the corners untouched. Quadrant 1 keeps corner 1, 2
     ''' keeps corner 2, 3 keeps corner 4 and 4 keeps corner 3. Example: with
     ''' (0,10),(10,10),(10,0),(0,0), quadrant 2 gives (5,10),(10,10),(10,5),(5,5).
     ''' </summary>
-    Private Function GetChild(ByRef RasterWert As Integer, ByRef oX1 As Double, ByRef oY1 As Double, ByRef oX2 As Double, ByRef oY2 As Double, ByRef oX3 As Double, ByRef oY3 As Double, ByRef oX4 As Double, ByRef oY4 As Double) As Boolean
-        If RasterWert < 1 Or RasterWert > 4 Then Return False
+    Private Function GetChild(ByRef Quadrant As Integer, ByRef oX1 As Double, ByRef oY1 As Double, ByRef oX2 As Double, ByRef oY2 As Double, ByRef oX3 As Double, ByRef oY3 As Double, ByRef oX4 As Double, ByRef oY4 As Double) As Boolean
+        If Quadrant < 1 Or Quadrant > 4 Then Return False
 
         Try
             Dim oCoord As Coordinate
-            Select Case RasterWert
+            Select Case Quadrant
                 Case 1
                     oX1 = oX1 : oY1 = oY1
                     oCoord = GetMiddleCoordinate(oX1, oY1, oX2, oY2) : oX2 = oCoord.X : oY2 = oCoord.Y
