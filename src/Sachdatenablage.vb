@@ -141,7 +141,7 @@ Friend Class Sachdatendatei
                 Dim DbfDateikopfData() As Byte = Leser.ReadBytes(cKopfLaenge)
                 If DbfDateikopfData.Length < cKopfLaenge Then Throw New System.IO.IOException("Die Sachdatendatei ist zu kurz: " & Dateiname)
                 Dim DbfAnzahlSaetze As Integer = System.BitConverter.ToInt32(DbfDateikopfData, 4)
-                Dim DbfFelderOffset As Integer = System.BitConverter.ToUInt16(DbfDateikopfData, 8)
+                Dim DbfKopfLaenge As Integer = System.BitConverter.ToUInt16(DbfDateikopfData, 8)
                 Dim DbfSatzLaenge As Integer = System.BitConverter.ToUInt16(DbfDateikopfData, 10)
                 Dim Zeichensatz As System.Text.Encoding
                 Dim CpgZeichensatz As System.Text.Encoding = ZeichensatzAusCpg(Dateiname)
@@ -152,7 +152,7 @@ Friend Class Sachdatendatei
                 End If
 
                 'Feldliste lesen
-                Dim DbfAnzahlFelder As Integer = (DbfFelderOffset - cKopfLaenge - 1) \ cFeldLaenge
+                Dim DbfAnzahlFelder As Integer = (DbfKopfLaenge - cKopfLaenge - 1) \ cFeldLaenge
                 ' A header length below 33 would give a negative count, so it is read as a
                 ' table with no columns.
                 If DbfAnzahlFelder < 0 Then DbfAnzahlFelder = 0
@@ -173,7 +173,7 @@ Friend Class Sachdatendatei
                 Next Feld
 
                 'Sätze lesen
-                DateiStrom.Seek(DbfFelderOffset, SeekOrigin.Begin)
+                DateiStrom.Seek(DbfKopfLaenge, SeekOrigin.Begin)
                 Dim DbfSatz(DbfSatzLaenge - 1) As Byte
                 For Satz As Integer = 0 To DbfAnzahlSaetze - 1
 
@@ -219,12 +219,12 @@ Friend Class Sachdatendatei
 
             Case clsFunctions.eShapeFieldType.IntegerField
 
-                Dim t As String = Roh.Trim()
+                Dim Zahltext As String = Roh.Trim()
                 ' Asterisks mark a number that did not fit its field width when it was
                 ' written.
-                If t = "" OrElse t.Contains("*") Then Return DBNull.Value
+                If Zahltext = "" OrElse Zahltext.Contains("*") Then Return DBNull.Value
                 Dim Ganzzahl As Integer
-                If Integer.TryParse(t, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, Ganzzahl) Then
+                If Integer.TryParse(Zahltext, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, Ganzzahl) Then
                     Return Ganzzahl
                 Else
                     Return DBNull.Value
@@ -232,10 +232,10 @@ Friend Class Sachdatendatei
 
             Case clsFunctions.eShapeFieldType.DoubleField
 
-                Dim t As String = Roh.Trim()
-                If t = "" OrElse t.Contains("*") Then Return DBNull.Value
+                Dim Zahltext As String = Roh.Trim()
+                If Zahltext = "" OrElse Zahltext.Contains("*") Then Return DBNull.Value
                 Dim Fliesskommazahl As Double
-                If Double.TryParse(t, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, Fliesskommazahl) Then
+                If Double.TryParse(Zahltext, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, Fliesskommazahl) Then
                     Return Fliesskommazahl
                 Else
                     Return DBNull.Value
@@ -307,7 +307,7 @@ Friend Class Sachdatendatei
                 'Feldliste
                 Dim Namen As New List(Of String)
                 For Each Feld As Sachfeld In Felder
-                    Dim FeldDaten(31) As Byte
+                    Dim FeldDaten(cFeldLaenge - 1) As Byte
                     Dim NameBytes() As Byte = Zeichensatz.GetBytes(Feld.ColumnName)
                     ' Only 10 bytes of the name are copied, so byte 10 of the 11-byte name
                     ' area stays zero and the reader's scan for the first zero byte ends the
@@ -331,13 +331,13 @@ Friend Class Sachdatendatei
 
                 'Sätze
                 Dim Puffer(SatzLaenge - 1) As Byte
-                For Each DataRow As DataRow In Tabelle.Rows
+                For Each Zeile As DataRow In Tabelle.Rows
                     'Satzkennung
                     For i As Integer = 0 To SatzLaenge - 1 : Puffer(i) = cSatzGueltig : Next i
                     Dim Position As Integer = 1
                     For Each Feld As Sachfeld In Felder
                         Dim Breite As Integer = Feld.Laenge
-                        Dim Wert As String = FormeWert(DataRow, Feld)
+                        Dim Wert As String = FormeWert(Zeile, Feld)
                         If Wert <> "" Then
                             Dim WertBytes() As Byte = Zeichensatz.GetBytes(Wert)
                             Dim KopierLaenge As Integer = Math.Min(WertBytes.Length, Breite)
@@ -346,7 +346,7 @@ Friend Class Sachdatendatei
                         Position += Breite
                     Next Feld
                     Schreiber.Write(Puffer)
-                Next DataRow
+                Next Zeile
 
             End Using
         End Using

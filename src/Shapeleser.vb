@@ -142,8 +142,8 @@ Friend Class Shapeleser
                 Leser.ReadInt32()
                 ' The file-level type only sets the layer kind; each record's own type decides how
                 ' that record is read.
-                Dim ZweiterFormtyp As Shapeformtyp = CType(Leser.ReadInt32(), Shapeformtyp)
-                Satz.Geometrieart = ArtVon(ZweiterFormtyp)
+                Dim DateiFormtyp As Shapeformtyp = CType(Leser.ReadInt32(), Shapeformtyp)
+                Satz.Geometrieart = ArtVon(DateiFormtyp)
 
                 ' Rechteck- und Höhenangaben werden übergangen; die Ausdehnung
                 ' wird neu gerechnet.
@@ -354,8 +354,8 @@ Friend Class Shapeleser
         ' Zuordnung aller Ringe: wie oft liegt ein Ring in anderen Ringen?
         Dim Lagefinder As New Dictionary(Of LinearRing, IndexedPointInAreaLocator)()
         Dim Inhalte As New Dictionary(Of LinearRing, Double)()
-        Dim Innen As New List(Of LinearRing)()
-        Dim Aussen As New List(Of LinearRing)()
+        Dim Aussenringe As New List(Of LinearRing)()
+        Dim Lochringe As New List(Of LinearRing)()
         For Each Ring In Ringe
             Dim ZahlUmschliessend As Integer = 0
             ' The query only narrows the search by intersecting envelopes. LiegtIn still requires
@@ -369,36 +369,34 @@ Friend Class Shapeleser
             ' Gerade Anzahl umschließender Ringe: Außenring;
             ' ungerade Anzahl: Loch.
             If ZahlUmschliessend Mod 2 = 0 Then
-                ' From here on Innen holds the outer rings and Aussen the holes, and every later
-                ' step uses the lists in that sense.
-                Innen.Add(Ring)
+                Aussenringe.Add(Ring)
             Else
-                Aussen.Add(Ring)
+                Lochringe.Add(Ring)
             End If
         Next
         ' This runs only when every ring counted as a hole. The largest ring is then promoted so
-        ' that at least one polygon results. Aussen(0) exists because there are at least two rings
-        ' here.
-        If Innen.Count = 0 Then
+        ' that at least one polygon results. Lochringe(0) exists because there are at least two
+        ' rings here.
+        If Aussenringe.Count = 0 Then
             ' Kein Außenring gefunden; größten Ring als Außenring behandeln.
-            Dim Groesster As LinearRing = Aussen(0)
-            For Each Ring In Aussen
+            Dim Groesster As LinearRing = Lochringe(0)
+            For Each Ring In Lochringe
                 If Flaecheninhalt(Ring, Inhalte) > Flaecheninhalt(Groesster, Inhalte) Then
                     Groesster = Ring
                 End If
             Next
-            Innen.Add(Groesster)
-            Aussen.Remove(Groesster)
+            Aussenringe.Add(Groesster)
+            Lochringe.Remove(Groesster)
         End If
 
         ' Jedem Loch den Außenring mit der kleinsten Fläche zuordnen, der es
         ' umschließt.
         Dim Loecher As New Dictionary(Of LinearRing, List(Of LinearRing))()
         ' Rings with the same vertices count as one key, so they share one list instead of clashing.
-        For Each Ring In Innen
+        For Each Ring In Aussenringe
             Loecher(Ring) = New List(Of LinearRing)()
         Next
-        For Each Ring In Aussen
+        For Each Ring In Lochringe
             Dim Vater As LinearRing = Nothing
             ' Among all outer rings that contain the hole, the smallest is its nearest parent.
             ' With nested rings A, B, C and D, the ring D lies in both A and C. C has the smaller
@@ -419,13 +417,13 @@ Friend Class Shapeleser
             Else
                 ' Loch ohne umschließenden Außenring; als eigener Außenring
                 ' behandeln.
-                Innen.Add(Ring)
+                Aussenringe.Add(Ring)
                 Loecher(Ring) = New List(Of LinearRing)()
             End If
         Next
 
         Dim Polygone As New List(Of Polygon)()
-        For Each Ring In Innen
+        For Each Ring In Aussenringe
             ' Outer rings are turned clockwise and holes counter-clockwise.
             Dim Rand As LinearRing = MitUmlauf(Ring, False, Werk)
             Dim LochListe As LinearRing() = Loecher(Ring).ToArray()

@@ -17,8 +17,8 @@ Module Programm
         End If
 
         Console.WriteLine("Objekte:   " & Satz.Anzahl)
-        Dim A = Satz.Ausdehnung
-        Console.WriteLine("Ausdehnung: {0} {1} - {2} {3}", A.MinX, A.MinY, A.MaxX, A.MaxY)
+        Dim Rahmen = Satz.Ausdehnung
+        Console.WriteLine("Ausdehnung: {0} {1} - {2} {3}", Rahmen.MinX, Rahmen.MinY, Rahmen.MaxX, Rahmen.MaxY)
         Console.WriteLine("EPSG:      " & Satz.EPSG)
 
         If Satz.Anzahl > 0 AndAlso Satz(0).Geometrie IsNot Nothing Then

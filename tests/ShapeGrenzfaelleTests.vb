@@ -1,4 +1,4 @@
-Public Class ShapeMendTests
+Public Class ShapeGrenzfaelleTests
 
     Private Shared Function Punkte(ParamArray Werte() As Object) As Vektorsatz
         Dim Satz As New Vektorsatz(Geometrieart.Punkt)

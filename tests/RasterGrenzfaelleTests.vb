@@ -1,4 +1,4 @@
-Public Class RasterMendTests
+Public Class RasterGrenzfaelleTests
 
     <Fact>
     Public Sub EckenAbUntenRechtsGebenGueltigesVieleck()

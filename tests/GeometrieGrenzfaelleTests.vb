@@ -1,6 +1,6 @@
 Imports NORNERIO.Standard.WebTile.Geometrie
 
-Public Class GeometryMendTests
+Public Class GeometrieGrenzfaelleTests
 
     Private Shared ReadOnly Fabrik As New GeometryFactory()
 
@@ -51,15 +51,15 @@ Public Class GeometryMendTests
 
     <Fact>
     Public Sub MittelpunktEinerLinie()
-        Dim f As New clsFunctions()
-        Dim Schraeg = f.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(1, 10)}))
+        Dim Funktionen As New clsFunctions()
+        Dim Schraeg = Funktionen.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(1, 10)}))
         Assert.Equal(0.5, Schraeg.X, 6)
         Assert.Equal(5.0, Schraeg.Y, 6)
-        Dim Senkrecht = f.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(0, 7), New Coordinate(0, 10)}))
+        Dim Senkrecht = Funktionen.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(0, 7), New Coordinate(0, 10)}))
         Assert.Equal(0.0, Senkrecht.X, 6)
         Assert.Equal(5.0, Senkrecht.Y, 6)
         ' Half the length ends exactly on the middle vertex.
-        Assert.Equal(New Coordinate(2, 0), f.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(2, 0), New Coordinate(2, 2)})))
+        Assert.Equal(New Coordinate(2, 0), Funktionen.GetCenterPoint(Fabrik.CreateLineString({New Coordinate(0, 0), New Coordinate(2, 0), New Coordinate(2, 2)})))
     End Sub
 
     ' Two 1 km squares in UTM 32; the point lies 200 m from the first and 800 m from the second.
